@@ -1,0 +1,153 @@
+' Stand-in for the Oracle client (Oracle.DataAccess.Client). It hands every call on to Npgsql, so the
+' program runs against PostgreSQL; Oracle's SQL dialect is rewritten by OracleDialect before it runs.
+Imports System.Data.Common
+Imports Npgsql
+
+Namespace Client
+
+    Public Class OracleConnection
+        Implements IDisposable
+
+        Friend ReadOnly Inner As NpgsqlConnection
+
+        Public Sub New()
+            Inner = New NpgsqlConnection()
+        End Sub
+
+        Public Sub New(connectionString As String)
+            Inner = New NpgsqlConnection(connectionString)
+        End Sub
+
+        Public Property ConnectionString As String
+            Get
+                Return Inner.ConnectionString
+            End Get
+            Set(value As String)
+                Inner.ConnectionString = value
+            End Set
+        End Property
+
+        Public ReadOnly Property State As ConnectionState
+            Get
+                Return Inner.State
+            End Get
+        End Property
+
+        Public Sub Open()
+            Inner.Open()
+        End Sub
+
+        Public Sub Close()
+            Inner.Close()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Inner.Dispose()
+        End Sub
+    End Class
+
+    Public Class OracleParameter
+        Public Property ParameterName As String
+        Public Property Value As Object
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(name As String, value As Object)
+            ParameterName = name
+            Me.Value = value
+        End Sub
+    End Class
+
+    Public Class OracleParameterCollection
+        Inherits List(Of OracleParameter)
+
+        Public Overloads Function Add(name As String, value As Object) As OracleParameter
+            Dim p As New OracleParameter(name, value)
+            Add(p)
+            Return p
+        End Function
+    End Class
+
+    Public Class OracleCommand
+        Implements IDisposable
+
+        Public Property CommandType As CommandType = CommandType.Text
+        Public Property CommandText As String
+        Public Property Connection As OracleConnection
+        Public ReadOnly Property Parameters As New OracleParameterCollection
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(commandText As String, connection As OracleConnection)
+            Me.CommandText = commandText
+            Me.Connection = connection
+        End Sub
+
+        Private Function Prepare() As NpgsqlCommand
+            Dim cmd As New NpgsqlCommand(OracleDialect.ToPostgres(CommandText), Connection.Inner)
+            For Each p In Parameters
+                cmd.Parameters.AddWithValue(p.ParameterName.TrimStart(":"c), If(p.Value, DBNull.Value))
+            Next
+            Return cmd
+        End Function
+
+        Public Function ExecuteReader() As OracleDataReader
+            Return New OracleDataReader(Prepare().ExecuteReader())
+        End Function
+
+        Public Function ExecuteScalar() As Object
+            Return Prepare().ExecuteScalar()
+        End Function
+
+        Public Function ExecuteNonQuery() As Integer
+            Return Prepare().ExecuteNonQuery()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    Public Class OracleDataReader
+        Implements IDisposable
+
+        Private ReadOnly mReader As DbDataReader
+
+        Friend Sub New(reader As DbDataReader)
+            mReader = reader
+        End Sub
+
+        Public Function Read() As Boolean
+            Return mReader.Read()
+        End Function
+
+        ' Column names are found whatever their case: PostgreSQL folds unquoted names to lower case.
+        Default Public ReadOnly Property Item(name As String) As Object
+            Get
+                Return mReader.GetValue(mReader.GetOrdinal(name))
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(index As Integer) As Object
+            Get
+                Return mReader.GetValue(index)
+            End Get
+        End Property
+
+        Public ReadOnly Property HasRows As Boolean
+            Get
+                Return mReader.HasRows
+            End Get
+        End Property
+
+        Public Sub Close()
+            mReader.Close()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mReader.Dispose()
+        End Sub
+    End Class
+
+End Namespace
