@@ -135,9 +135,9 @@ Namespace Client
             End Get
         End Property
 
-        Public ReadOnly Property HasRows As Boolean
+        Public ReadOnly Property FieldCount As Integer
             Get
-                Return mReader.HasRows
+                Return mReader.FieldCount
             End Get
         End Property
 
