@@ -1,17 +1,21 @@
 Imports System.IO
-Imports System.Reflection
 Imports Oracle.DataAccess.Client
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs the program in the test process as a user starts it: a fresh database with the sample data,
-''' fresh module state, the main window shown. Dialogs that open on the way are answered by Answer.
+''' fresh module state, the main window shown.
 ''' </summary>
 Public Module TestProgram
 
     Public ReadOnly RepoRoot As String = FindRepoRoot()
     Public Const ConnectionString As String = "Host=127.0.0.1;Port=5432;Database=h2541mt;Username=h2541mt;Password=h2541mt"
+
+    ''' <summary>
+    ''' The program's start folder (Application.StartupPath; under the test host, the host's folder).
+    ''' </summary>
+    Public ReadOnly StartDir As String = Application.StartupPath
 
     Private Function FindRepoRoot() As String
         Dim dir = AppDomain.CurrentDomain.BaseDirectory
@@ -30,11 +34,27 @@ Public Module TestProgram
         End Using
     End Sub
 
-    ''' <summary>Empties the database and loads the schema and the sample data.</summary>
+    ''' <summary>Empties the database and loads the schema and the sample data; a fresh start folder.</summary>
     Public Sub ResetDatabase()
+        StageStartFolder()
         ExecSql("DROP SCHEMA public CASCADE; CREATE SCHEMA public;")
         ExecSql(File.ReadAllText(Path.Combine(RepoRoot, "db", "schema.sql")))
         ExecSql(File.ReadAllText(Path.Combine(RepoRoot, "db", "sample.sql")))
+    End Sub
+
+    ''' <summary>
+    ''' The start folder as installed: the settings as shipped, no screen definition yet, clsCommDB.dll
+    ''' and the price-change program beside the exe.
+    ''' </summary>
+    Public Sub StageStartFolder()
+        Dim outDir = AppDomain.CurrentDomain.BaseDirectory
+        Directory.CreateDirectory(Path.Combine(StartDir, "INI"))
+        File.Copy(Path.Combine(outDir, "INI", "初期設定.xml"), Path.Combine(StartDir, "INI", "初期設定.xml"), True)
+        File.Delete(Path.Combine(StartDir, "INI", "H2541MT_商品分析管理表.xml"))
+        If Path.GetFullPath(outDir).TrimEnd("/"c) = Path.GetFullPath(StartDir).TrimEnd("/"c) Then Return
+        For Each name In {"clsCommDB.dll", "H8221MT.exe", "H8221MT.exe.config"}
+            File.Copy(Path.Combine(outDir, name), Path.Combine(StartDir, name), True)
+        Next
     End Sub
 
     ''' <summary>Module state as at a fresh start of the program.</summary>
