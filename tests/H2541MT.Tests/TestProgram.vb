@@ -73,3 +73,41 @@ Public Module TestProgram
     End Function
 
 End Module
+
+''' <summary>
+''' Answers the modal windows that open while an action runs: message boxes are recorded and closed;
+''' any other window is handed to the answer function (which ticks, types and presses its buttons).
+''' </summary>
+Public Class DialogAnswerer
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly mAnswer As Action(Of Form)
+    Private ReadOnly mSeen As New HashSet(Of Form)
+
+    Public Sub New(Optional answer As Action(Of Form) = Nothing)
+        mAnswer = answer
+    End Sub
+
+    Public Sub Run(action As Action)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, AddressOf OnTick
+            timer.Start()
+            action()
+        End Using
+    End Sub
+
+    Private Sub OnTick(sender As Object, e As EventArgs)
+        For Each frm In Application.OpenForms.Cast(Of Form).ToList()
+            If Not frm.Visible OrElse Not frm.Modal OrElse mSeen.Contains(frm) Then Continue For
+            mSeen.Add(frm)
+            If frm.GetType().Name = "MessageBoxForm" Then
+                Dim field = frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Messages.Add(If(field Is Nothing, frm.Text, CStr(field.GetValue(frm))))
+                frm.Close()
+            ElseIf mAnswer IsNot Nothing Then
+                mAnswer(frm)
+            Else
+                frm.Close()
+            End If
+        Next
+    End Sub
+End Class

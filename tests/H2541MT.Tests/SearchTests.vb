@@ -1,0 +1,104 @@
+''' <summary>F12: the analysis table of the sample data for 2026/11, by the given SQL and formulas.</summary>
+Public Class SearchTests
+    Implements IDisposable
+
+    Private ReadOnly frm As ProductAnalysisForm
+
+    Public Sub New()
+        ResetDatabase()
+        frm = StartProgram()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        frm.Dispose()
+    End Sub
+
+    Private Function Search(from As String, [to] As String) As DialogAnswerer
+        frm.txt売上期間_F.Text = from
+        frm.txt売上期間_T.Text = [to]
+        Dim answerer As New DialogAnswerer
+        answerer.Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
+        Return answerer
+    End Function
+
+    Private Shared Function Row(key As String, value As Object) As DataRow
+        Return gdtbMain.Select(key & " = '" & value.ToString & "'").Single()
+    End Function
+
+    <Fact>
+    Public Sub ItemRowAtCost()
+        Search("2026/11/01", "2026/11/30")
+        Assert.Equal(4, gdtbMain.Rows.Count)
+        Assert.Equal(4, frm.mrsMEISAI.RowCount)
+        Dim r = Row("JAN", 4900000000011L)
+        Assert.Equal("BL-100", r("HINBAN"))
+        Assert.Equal("ブラウス レッド Ｓ", r("JAN_NM"))
+        Assert.Equal(10, r("MAKER"))
+        Assert.Equal({10D, 6000D, 10000D, 500D}, {r("URIAGE_KOSU"), r("URIAGE_DKEI"), r("URIAGE_UKEI"), r("URIAGE_NEBIKI")})
+        Assert.Equal({20D, 12000D, 20000D, 3D, 1800D, 3000D}, {r("SIIRE_KOSU"), r("SIIRE_DKEI"), r("SIIRE_UKEI"), r("IDO_KOSU"), r("IDO_DKEI"), r("IDO_UKEI")})
+        Assert.Equal(-1000D, r("BAIHEN_SAGAKU"))
+        Assert.Equal({16D, 9600D, 15000D, 4800D}, {r("ZAIKO_KOSU"), r("ZAIKO_DKEI"), r("ZAIKO_UKEI"), r("KISYU_ZAIKO")})
+        Assert.Equal({12000D, 7200D, 12000D, 4000D}, {r("KIKAN_SIIRE"), r("KIKAN_GENKA"), r("KIKAN_BAIKA"), r("ARARIEKI")})
+        Assert.Equal({49.18D, 46.154D}, {r("KOSEI_URIAGE"), r("KOSEI_SIIRE")})
+        Assert.Equal({40D, 38.8D, 40D}, {r("RITSU_RIEKI"), r("RITSU_NEIRE"), r("RITSU_HUDAIRE")})
+        Assert.Equal({1.4D, 48D, 56D, 2754.1D}, {r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOUSA_HIRITSU"), r("RIEKI_KOKENDO")})
+        Assert.Equal("期首原価", frm.mrsMEISAI.ColumnHeaders(0).Cells(28).Value)
+    End Sub
+
+    <Fact>
+    Public Sub PartNumberRowAtRetail()
+        frm.rbn_品番別.Checked = True
+        frm.rbn_売価.Checked = True
+        Search("2026/11/01", "2026/11/30")
+        Assert.Equal(3, gdtbMain.Rows.Count)
+        Dim r = Row("HINBAN", "BL-100")
+        Assert.Equal({0L, "ブラウス", 10}, {r("JAN"), r("JAN_NM"), r("MAKER")})
+        Assert.Equal({14D, 8400D, 14000D, 500D, -1000D}, {r("URIAGE_KOSU"), r("URIAGE_DKEI"), r("URIAGE_UKEI"), r("URIAGE_NEBIKI"), r("BAIHEN_SAGAKU")})
+        Assert.Equal({22D, 13200D, 21000D, 8000D}, {r("ZAIKO_KOSU"), r("ZAIKO_DKEI"), r("ZAIKO_UKEI"), r("KISYU_ZAIKO")})
+        Assert.Equal({65.574D, 69.231D, 40D, 39.2D}, {r("KOSEI_URIAGE"), r("KOSEI_SIIRE"), r("RITSU_RIEKI"), r("RITSU_NEIRE")})
+        ' Retail basis: turnover 16000*365 / ((8000+21000)/2*255) = 1.579..., stock days 21000*30/14000.
+        Assert.Equal({1.6D, 45D, 64D, 4196.7D}, {r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOUSA_HIRITSU"), r("RIEKI_KOKENDO")})
+        Assert.Equal("期首売価", frm.mrsMEISAI.ColumnHeaders(0).Cells(28).Value)
+    End Sub
+
+    <Fact>
+    Public Sub QuantityBasisAndNameOptions()
+        ' One item master for all stores (999/40), colour and size names from the item (49/50),
+        ' departments with ZKUBN 2 left out (97), the supplier in the maker column (330).
+        ExecSql("UPDATE SYOHN SET TENPO = 0 WHERE TENPO = 1; DELETE FROM SYOHN WHERE TENPO = 2;" &
+                "INSERT INTO SNAME (KAISYA, MAIN, SUB, NM, NM2, VALUE1, VALUE2) VALUES " &
+                "(1, 999, 40, '', '', 1, 0), (1, 999, 49, '', '', 1, 0), (1, 999, 50, '', '', 1, 0), (1, 999, 97, '', '', 1, 0), (1, 999, 330, '', '', 1, 0)")
+        frm.Dispose()
+        Dim frm2 = StartProgram()
+        Try
+            frm2.rbn_数量.Checked = True
+            frm2.txt売上期間_F.Text = "2026/11/01"
+            frm2.txt売上期間_T.Text = "2026/11/30"
+            Call New DialogAnswerer().Run(Sub() frm2.CntFP.cntFkey_Down_Chk(12))
+            Assert.Equal(3, gdtbMain.Rows.Count)                     ' the towel's department (ZKUBN 2) is left out
+            Dim r = Row("JAN", 4900000000011L)
+            Assert.Equal("ブラウス RED S", r("JAN_NM"))
+            Assert.Equal(100, r("MAKER"))
+            ' Quantity basis: turnover 12*365 / ((8+16)/2*255), stock days 16*30/10; sales share of 23500.
+            Assert.Equal({8D, 1.4D, 48D, 51.064D}, {r("KISYU_ZAIKO"), r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOSEI_URIAGE")})
+            Assert.Equal("仕入先", frm2.mrsMEISAI.ColumnHeaders(0).Cells("ColumnHeaderCellMaker").Value)
+        Finally
+            frm2.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PeriodFromAfterToIsRefused()
+        Dim answerer = Search("2026/11/30", "2026/11/01")
+        Assert.Equal({"売上期間の範囲指定に誤りがあります。"}, answerer.Messages)
+        Assert.Equal(0, frm.mrsMEISAI.RowCount)
+    End Sub
+
+    <Fact>
+    Public Sub NothingMatchesSaysSo()
+        Dim answerer = Search("2025/01/01", "2025/01/31")
+        Assert.Equal({"対象データが存在しません。"}, answerer.Messages)
+        Assert.Equal(0, gdtbMain.Rows.Count)
+    End Sub
+
+End Class
