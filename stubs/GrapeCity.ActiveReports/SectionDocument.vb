@@ -17,6 +17,10 @@ Namespace Document
         ''' </summary>
         Public Function Print(showPrintDialog As Boolean, showStatusDialog As Boolean, usePrintingThread As Boolean) As Boolean
             If Pages.Count = 0 Then Return False
+            ' Mono takes an unknown printer name as valid and then fails inside Print.
+            Dim installed = PrinterSettings.InstalledPrinters.Cast(Of String)()
+            If Not installed.Any(Function(n) String.IsNullOrEmpty(Printer.PrinterName) OrElse
+                                             String.Equals(n, Printer.PrinterName, StringComparison.OrdinalIgnoreCase)) Then Return False
             Dim intNext As Integer = 0
             Using pd As New PrintDocument
                 pd.DocumentName = If(Name = "", "Report", Name)

@@ -14,7 +14,7 @@ Namespace Viewer.Win
         Private ReadOnly mBtnLast As New ToolStripButton("▶|") With {.ToolTipText = "最終ページ"}
         Private ReadOnly mCboZoom As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .AutoSize = False, .Width = 70}
         Private ReadOnly mPanel As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.DimGray}
-        Private ReadOnly mPic As New PictureBox With {.SizeMode = PictureBoxSizeMode.AutoSize, .Location = New Point(10, 10)}
+        Private ReadOnly mPic As New PageBox With {.Location = New Point(10, 10)}
         Private ReadOnly mZooms As Single() = {0.5F, 0.75F, 1.0F, 1.25F, 1.5F, 2.0F}
 
         Private mDocument As SectionDocument
@@ -88,10 +88,8 @@ Namespace Viewer.Win
             mBtnPrev.Enabled = mPage > 1
             mBtnNext.Enabled = mPage < intCount
             mBtnLast.Enabled = mPage < intCount
-            Dim old = mPic.Image
-            mPic.Image = If(intCount = 0, Nothing, mDocument.Pages(mPage - 1).ToBitmap(96 * mZoom))
-            If old IsNot Nothing Then old.Dispose()
             mPanel.AutoScrollPosition = New Point(0, 0)
+            mPic.SetImage(If(intCount = 0, Nothing, mDocument.Pages(mPage - 1).ToBitmap(96 * mZoom)))
         End Sub
 
         Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
@@ -105,10 +103,39 @@ Namespace Viewer.Win
         End Function
 
         Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing AndAlso mPic.Image IsNot Nothing Then mPic.Image.Dispose()
+            If disposing Then mPic.SetImage(Nothing)
             MyBase.Dispose(disposing)
         End Sub
 
+    End Class
+
+    ''' <summary>Shows one page bitmap at its own size; it owns the bitmap.</summary>
+    Friend Class PageBox
+        Inherits Control
+
+        Private mImage As Bitmap
+
+        Public Sub New()
+            SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint, True)
+            BackColor = Color.White
+        End Sub
+
+        Public Sub SetImage(bmp As Bitmap)
+            If mImage IsNot Nothing Then mImage.Dispose()
+            mImage = Nothing
+            If bmp IsNot Nothing Then
+                ' A 32-bit copy: Mono draws 24-bit bitmaps on screen as blank.
+                mImage = New Bitmap(bmp)
+                bmp.Dispose()
+            End If
+            Size = If(mImage Is Nothing, Size.Empty, mImage.Size)
+            Visible = mImage IsNot Nothing
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            If mImage IsNot Nothing Then e.Graphics.DrawImage(mImage, New Rectangle(0, 0, mImage.Width, mImage.Height))
+        End Sub
     End Class
 
 End Namespace
