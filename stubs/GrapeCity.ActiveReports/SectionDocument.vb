@@ -34,14 +34,21 @@ Namespace Document
                 Printer.PrinterSettings = pd.PrinterSettings
 
                 Dim first = Pages(0)
-                pd.DefaultPageSettings.Landscape = first.Width > first.Height
-                For Each ps As PaperSize In pd.PrinterSettings.PaperSizes
-                    If Math.Abs(Math.Min(ps.Width, ps.Height) - Math.Min(first.Width, first.Height) * 100) < 3 AndAlso
-                       Math.Abs(Math.Max(ps.Width, ps.Height) - Math.Max(first.Width, first.Height) * 100) < 3 Then
-                        pd.DefaultPageSettings.PaperSize = ps
-                        Exit For
-                    End If
-                Next
+                If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                    ' Mono: paper the size of the page, upright. With Landscape set, CUPS turns every
+                    ' page after the first the wrong way.
+                    pd.DefaultPageSettings.Landscape = False
+                    pd.DefaultPageSettings.PaperSize = New PaperSize("Page", CInt(first.Width * 100), CInt(first.Height * 100))
+                Else
+                    pd.DefaultPageSettings.Landscape = first.Width > first.Height
+                    For Each ps As PaperSize In pd.PrinterSettings.PaperSizes
+                        If Math.Abs(Math.Min(ps.Width, ps.Height) - Math.Min(first.Width, first.Height) * 100) < 3 AndAlso
+                           Math.Abs(Math.Max(ps.Width, ps.Height) - Math.Max(first.Width, first.Height) * 100) < 3 Then
+                            pd.DefaultPageSettings.PaperSize = ps
+                            Exit For
+                        End If
+                    Next
+                End If
                 If showStatusDialog Then
                     pd.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController)
                 Else
