@@ -21,6 +21,11 @@ Public Class SearchTests
         Return answerer
     End Function
 
+    ''' <summary>The row's values of the columns as decimals (the database gives them with two decimals).</summary>
+    Private Shared Function Nums(r As DataRow, ParamArray columns() As String) As Decimal()
+        Return columns.Select(Function(c) CDec(r(c))).ToArray()
+    End Function
+
     Private Shared Function Row(key As String, value As Object) As DataRow
         Return gdtbMain.Select(key & " = '" & value.ToString & "'").Single()
     End Function
@@ -34,14 +39,14 @@ Public Class SearchTests
         Assert.Equal("BL-100", r("HINBAN"))
         Assert.Equal("ブラウス レッド Ｓ", r("JAN_NM"))
         Assert.Equal(10, r("MAKER"))
-        Assert.Equal({10D, 6000D, 10000D, 500D}, {r("URIAGE_KOSU"), r("URIAGE_DKEI"), r("URIAGE_UKEI"), r("URIAGE_NEBIKI")})
-        Assert.Equal({20D, 12000D, 20000D, 3D, 1800D, 3000D}, {r("SIIRE_KOSU"), r("SIIRE_DKEI"), r("SIIRE_UKEI"), r("IDO_KOSU"), r("IDO_DKEI"), r("IDO_UKEI")})
-        Assert.Equal(-1000D, r("BAIHEN_SAGAKU"))
-        Assert.Equal({16D, 9600D, 15000D, 4800D}, {r("ZAIKO_KOSU"), r("ZAIKO_DKEI"), r("ZAIKO_UKEI"), r("KISYU_ZAIKO")})
-        Assert.Equal({12000D, 7200D, 12000D, 4000D}, {r("KIKAN_SIIRE"), r("KIKAN_GENKA"), r("KIKAN_BAIKA"), r("ARARIEKI")})
-        Assert.Equal({49.18D, 46.154D}, {r("KOSEI_URIAGE"), r("KOSEI_SIIRE")})
-        Assert.Equal({40D, 38.8D, 40D}, {r("RITSU_RIEKI"), r("RITSU_NEIRE"), r("RITSU_HUDAIRE")})
-        Assert.Equal({1.4D, 48D, 56D, 2754.1D}, {r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOUSA_HIRITSU"), r("RIEKI_KOKENDO")})
+        Assert.Equal({10D, 6000D, 10000D, 500D}, Nums(r, "URIAGE_KOSU", "URIAGE_DKEI", "URIAGE_UKEI", "URIAGE_NEBIKI"))
+        Assert.Equal({20D, 12000D, 20000D, 3D, 1800D, 3000D}, Nums(r, "SIIRE_KOSU", "SIIRE_DKEI", "SIIRE_UKEI", "IDO_KOSU", "IDO_DKEI", "IDO_UKEI"))
+        Assert.Equal(-1000D, CDec(r("BAIHEN_SAGAKU")))
+        Assert.Equal({16D, 9600D, 15000D, 4800D}, Nums(r, "ZAIKO_KOSU", "ZAIKO_DKEI", "ZAIKO_UKEI", "KISYU_ZAIKO"))
+        Assert.Equal({12000D, 7200D, 12000D, 4000D}, Nums(r, "KIKAN_SIIRE", "KIKAN_GENKA", "KIKAN_BAIKA", "ARARIEKI"))
+        Assert.Equal({49.18D, 46.154D}, Nums(r, "KOSEI_URIAGE", "KOSEI_SIIRE"))
+        Assert.Equal({40D, 38.8D, 40D}, Nums(r, "RITSU_RIEKI", "RITSU_NEIRE", "RITSU_HUDAIRE"))
+        Assert.Equal({1.4D, 48D, 56D, 2754.1D}, Nums(r, "ZAIKO_KAITENRITSU", "ZAIKO_NISSU", "KOUSA_HIRITSU", "RIEKI_KOKENDO"))
         Assert.Equal("期首原価", frm.mrsMEISAI.ColumnHeaders(0).Cells(28).Value)
     End Sub
 
@@ -52,12 +57,12 @@ Public Class SearchTests
         Search("2026/11/01", "2026/11/30")
         Assert.Equal(3, gdtbMain.Rows.Count)
         Dim r = Row("HINBAN", "BL-100")
-        Assert.Equal({0L, "ブラウス", 10}, {r("JAN"), r("JAN_NM"), r("MAKER")})
-        Assert.Equal({14D, 8400D, 14000D, 500D, -1000D}, {r("URIAGE_KOSU"), r("URIAGE_DKEI"), r("URIAGE_UKEI"), r("URIAGE_NEBIKI"), r("BAIHEN_SAGAKU")})
-        Assert.Equal({22D, 13200D, 21000D, 8000D}, {r("ZAIKO_KOSU"), r("ZAIKO_DKEI"), r("ZAIKO_UKEI"), r("KISYU_ZAIKO")})
-        Assert.Equal({65.574D, 69.231D, 40D, 39.2D}, {r("KOSEI_URIAGE"), r("KOSEI_SIIRE"), r("RITSU_RIEKI"), r("RITSU_NEIRE")})
+        Assert.Equal(New Object() {0L, "ブラウス", 10}, {r("JAN"), r("JAN_NM"), r("MAKER")})
+        Assert.Equal({14D, 8400D, 14000D, 500D, -1000D}, Nums(r, "URIAGE_KOSU", "URIAGE_DKEI", "URIAGE_UKEI", "URIAGE_NEBIKI", "BAIHEN_SAGAKU"))
+        Assert.Equal({22D, 13200D, 21000D, 8000D}, Nums(r, "ZAIKO_KOSU", "ZAIKO_DKEI", "ZAIKO_UKEI", "KISYU_ZAIKO"))
+        Assert.Equal({65.574D, 69.231D, 40D, 39.2D}, Nums(r, "KOSEI_URIAGE", "KOSEI_SIIRE", "RITSU_RIEKI", "RITSU_NEIRE"))
         ' Retail basis: turnover 16000*365 / ((8000+21000)/2*255) = 1.579..., stock days 21000*30/14000.
-        Assert.Equal({1.6D, 45D, 64D, 4196.7D}, {r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOUSA_HIRITSU"), r("RIEKI_KOKENDO")})
+        Assert.Equal({1.6D, 45D, 64D, 4196.7D}, Nums(r, "ZAIKO_KAITENRITSU", "ZAIKO_NISSU", "KOUSA_HIRITSU", "RIEKI_KOKENDO"))
         Assert.Equal("期首売価", frm.mrsMEISAI.ColumnHeaders(0).Cells(28).Value)
     End Sub
 
@@ -80,7 +85,7 @@ Public Class SearchTests
             Assert.Equal("ブラウス RED S", r("JAN_NM"))
             Assert.Equal(100, r("MAKER"))
             ' Quantity basis: turnover 12*365 / ((8+16)/2*255), stock days 16*30/10; sales share of 23500.
-            Assert.Equal({8D, 1.4D, 48D, 51.064D}, {r("KISYU_ZAIKO"), r("ZAIKO_KAITENRITSU"), r("ZAIKO_NISSU"), r("KOSEI_URIAGE")})
+            Assert.Equal({8D, 1.4D, 48D, 51.064D}, Nums(r, "KISYU_ZAIKO", "ZAIKO_KAITENRITSU", "ZAIKO_NISSU", "KOSEI_URIAGE"))
             Assert.Equal("仕入先", frm2.mrsMEISAI.ColumnHeaders(0).Cells("ColumnHeaderCellMaker").Value)
         Finally
             frm2.Dispose()

@@ -65,6 +65,8 @@ Public Module TestProgram
 
     ''' <summary>Starts the program: fresh modules, the main window loaded and shown.</summary>
     Public Function StartProgram() As ProductAnalysisForm
+        ' Windows on the test thread must not install their synchronization context: xunit would wait on it.
+        WindowsFormsSynchronizationContext.AutoInstall = False
         ResetModules()
         Dim frm As New ProductAnalysisForm
         frm.Show()
