@@ -2,20 +2,20 @@
 
 -- Sales, purchase and transfer transactions by store, item (JAN) and day.
 CREATE TABLE URTZM (KAISYA integer NOT NULL, TENPO integer NOT NULL, JAN bigint, S_DATE integer NOT NULL,
-  KUBN integer NOT NULL, KOSU numeric(13,2), DKEI numeric(15,2), URKEI numeric(15,2), UKEI numeric(15,2),
-  NEBK numeric(15,2), MAKER integer, SIIRE integer, KISETU integer, BUMON integer, HINBAN varchar(20),
+  KUBN integer NOT NULL, KOSU numeric, DKEI numeric, URKEI numeric, UKEI numeric,
+  NEBK numeric, MAKER integer, SIIRE integer, KISETU integer, BUMON integer, HINBAN varchar(20),
   DELDATE integer NOT NULL DEFAULT 0);
 CREATE TABLE SITZM (KAISYA integer NOT NULL, TENPO integer NOT NULL, JAN bigint, S_DATE integer NOT NULL,
-  KUBN integer NOT NULL, KOSU numeric(13,2), DKEI numeric(15,2), UKEI numeric(15,2),
+  KUBN integer NOT NULL, KOSU numeric, DKEI numeric, UKEI numeric,
   MAKER integer, SIIRE integer, KISETU integer, BUMON integer, HINBAN varchar(20),
   DELDATE integer NOT NULL DEFAULT 0);
 CREATE TABLE IDOTZ (KAISYA integer NOT NULL, TENPO integer NOT NULL, JAN bigint, S_DATE integer NOT NULL,
-  KUBN integer NOT NULL, FRKUBN integer, KOSU numeric(13,2), DKEI numeric(15,2), UKEI numeric(15,2),
+  KUBN integer NOT NULL, FRKUBN integer, KOSU numeric, DKEI numeric, UKEI numeric,
   MAKER integer, SIIRE integer, KISETU integer, BUMON integer, HINBAN varchar(20),
   DELDATE integer NOT NULL DEFAULT 0);
 -- Stock counted at a stocktake (S_DATE = the count's day).
 CREATE TABLE ZAITZ (KAISYA integer NOT NULL, TENPO integer NOT NULL, JAN bigint NOT NULL, S_DATE integer NOT NULL,
-  TAKOSU numeric(13,2), TADKEI numeric(15,2), TAUKEI numeric(15,2), KISETU integer, BUMON integer, HINBAN varchar(20),
+  TAKOSU numeric, TADKEI numeric, TAUKEI numeric, KISETU integer, BUMON integer, HINBAN varchar(20),
   DELDATE integer NOT NULL DEFAULT 0);
 -- Stocktake days of each store.
 CREATE TABLE TANRI (KAISYA integer NOT NULL, CD integer NOT NULL, TAN_DATE integer NOT NULL, DELDATE integer NOT NULL DEFAULT 0);
@@ -29,7 +29,7 @@ CREATE TABLE HINBAN (KAISYA integer NOT NULL, HINBAN varchar(20) NOT NULL, NM va
   SIIRE integer, BUMON integer, SETDATE integer NOT NULL DEFAULT 0);
 -- Name master: MAIN 8 colours, 6 sizes, 999 the options of the company.
 CREATE TABLE SNAME (KAISYA integer NOT NULL, MAIN integer NOT NULL, SUB bigint NOT NULL, NM varchar(60), NM2 varchar(200),
-  VALUE1 numeric(15,4), VALUE2 numeric(15,4), PRIMARY KEY (KAISYA, MAIN, SUB));
+  VALUE1 numeric, VALUE2 numeric, PRIMARY KEY (KAISYA, MAIN, SUB));
 -- System master: rounding, first month of the business year, closing day.
 CREATE TABLE SYSTM (KAISYA integer PRIMARY KEY, HASU integer NOT NULL DEFAULT 0, HAJIME integer NOT NULL, SIME integer NOT NULL);
 

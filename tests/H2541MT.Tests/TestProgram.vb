@@ -113,3 +113,59 @@ Public Class DialogAnswerer
         Next
     End Sub
 End Class
+
+''' <summary>What a user does in the windows the tests meet.</summary>
+Public Module UserActions
+
+    ''' <summary>The controls of a window, nested ones included.</summary>
+    Public Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    Public Function Find(Of T As Control)(parent As Control, Optional text As String = Nothing) As T
+        Return AllControls(parent).OfType(Of T).First(Function(c) text Is Nothing OrElse c.Text = text)
+    End Function
+
+    Public Sub Press(parent As Control, buttonText As String)
+        Find(Of Button)(parent, buttonText).PerformClick()
+    End Sub
+
+    ''' <summary>Answers a save dialog with a file path, or cancels it when the path is Nothing.</summary>
+    Public Sub AnswerSaveDialog(dialog As Form, filePath As String)
+        If filePath Is Nothing Then
+            Press(dialog, "Cancel")
+        Else
+            AllControls(dialog).OfType(Of ComboBox).Last(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text <> "").Text = filePath
+            Press(dialog, "Save")
+        End If
+    End Sub
+
+    ''' <summary>Raises a control's protected On... event method, as a mouse or key would.</summary>
+    Public Sub Raise(target As Control, onMethod As String, args As EventArgs)
+        target.GetType().GetMethod(onMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+    End Sub
+
+    ''' <summary>A function key of the second row (Shift+F1..F12 are 13..24), as the key panel raises it.</summary>
+    Public Sub ShiftKey(frm As ProductAnalysisForm, index As Integer)
+        Dim handler = CType(GetType(cntFkeyPanel.cntFkeyPanel).GetField("cntFkey_DownEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm.CntFP), [Delegate])
+        handler.DynamicInvoke(index)
+    End Sub
+
+    ''' <summary>Lets the window process its messages until the condition holds (at most 20 s).</summary>
+    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim limit = Now.AddSeconds(20)
+        Do Until condition() OrElse Now > limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>Sets the sales period and runs F12.</summary>
+    Public Sub Search(frm As ProductAnalysisForm, Optional from As String = "2026/11/01", Optional [to] As String = "2026/11/30")
+        frm.txt売上期間_F.Text = from
+        frm.txt売上期間_T.Text = [to]
+        Call New DialogAnswerer().Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
+    End Sub
+
+End Module
