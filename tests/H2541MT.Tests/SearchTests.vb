@@ -106,4 +106,14 @@ Public Class SearchTests
         Assert.Equal(0, gdtbMain.Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub FailedQueryIsLoggedAndLeavesTheGridEmpty()
+        ExecSql("ALTER TABLE IDOTZ RENAME TO IDOTZ_GONE")
+        Dim answerer = Search("2026/11/01", "2026/11/30")
+        Assert.Empty(answerer.Messages)
+        Assert.Equal(0, frm.mrsMEISAI.RowCount)
+        Dim log = IO.File.ReadAllText(IO.Path.Combine(StartDir, "LOG", Format(Now, "yyyyMMdd") & ".log"))
+        Assert.Contains("H2541MT,データ検索SQL 異常終了", log)
+    End Sub
+
 End Class
