@@ -112,3 +112,16 @@ Namespace Global.FrmMCalendar
     End Class
 
 End Namespace
+
+Partial Module ModHelpers
+
+    ''' <summary>Makes a form a fixed-size dialog centred on its owner.</summary>
+    Public Sub subInitDialog(ByVal frm As Form, ByVal sizClient As Size)
+        frm.FormBorderStyle = FormBorderStyle.FixedDialog
+        frm.StartPosition = FormStartPosition.CenterParent
+        frm.MaximizeBox = False
+        frm.MinimizeBox = False
+        frm.ClientSize = sizClient
+    End Sub
+
+End Module

@@ -17,11 +17,7 @@ Public Class mFrm選択Base
     Private ReadOnly btnCancel As New Button With {.Text = "戻る", .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterParent
-        MaximizeBox = False
-        MinimizeBox = False
-        ClientSize = New Size(360, 440)
+        subInitDialog(Me, New Size(360, 440))
         lstSelect.SetBounds(8, 8, 344, 384)
         btnAll.SetBounds(8, 400, 80, 30)
         btnNone.SetBounds(92, 400, 80, 30)
@@ -104,43 +100,40 @@ End Structure
 ''' The code-master dialog: opened with _Max 0 it loads every master row in the code range, none
 ''' ticked; opened again with the same _Max it keeps the ticks. OK sets _Max to the row count.
 ''' </summary>
-Public Class mFrmコード選択Base
+Public MustInherit Class mFrmコード選択Base
     Inherits mFrm選択Base
 
     Public gobjcommDB As clsCommDB.mclsCommDB
     Public mcnnMate As OracleConnection
     Public mintGroup_S As Integer
     Public mintGroup_E As Integer
-    Protected mintMax As Integer
-    Protected mudtRows() As 選択Data
-    Protected mstrTable As String
-    Protected mintS As Integer
-    Protected mintE As Integer
 
-    Protected Overrides Sub subLoadRows()
-        If mintMax = 0 OrElse mudtRows Is Nothing Then
-            Dim lstRows = fncMasterRows(mcnnMate, mstrTable, mintS, mintE)
-            ReDim mudtRows(lstRows.Count - 1)
+    ''' <summary>Loads the master's rows in the range unless they are held, and lists them.</summary>
+    Protected Sub subLoad(ByVal strTable As String, ByVal intMax As Integer, ByRef udtRows() As 選択Data, ByVal intS As Integer, ByVal intE As Integer)
+        If intMax = 0 OrElse udtRows Is Nothing Then
+            Dim lstRows = fncMasterRows(mcnnMate, strTable, intS, intE)
+            ReDim udtRows(lstRows.Count - 1)
             For intI As Integer = 0 To lstRows.Count - 1
-                mudtRows(intI).intCd = CInt(lstRows(intI)(0))
-                mudtRows(intI).strNM = lstRows(intI)(1).ToString
-                mudtRows(intI).strTNM = mudtRows(intI).strNM
-                mudtRows(intI).strBNM = mudtRows(intI).strNM
+                udtRows(intI).intCd = CInt(lstRows(intI)(0))
+                udtRows(intI).strNM = lstRows(intI)(1).ToString
+                udtRows(intI).strTNM = udtRows(intI).strNM
+                udtRows(intI).strBNM = udtRows(intI).strNM
             Next
         End If
-        For Each udtRow In mudtRows
+        For Each udtRow In udtRows
             subAddItem(Format(udtRow.intCd, "####0"), udtRow.strNM, udtRow.blnSEL)
         Next
     End Sub
 
-    Protected Overrides Sub subSaveRows()
-        For intI As Integer = 0 To mudtRows.Length - 1
+    ''' <summary>Copies the ticks into the rows; the row count becomes _Max.</summary>
+    Protected Sub subSave(ByRef intMax As Integer, ByVal udtRows() As 選択Data)
+        For intI As Integer = 0 To udtRows.Length - 1
             Dim blnChecked = lstSelect.GetItemChecked(intI)
-            mudtRows(intI).blnSEL = blnChecked
-            mudtRows(intI).blnTSEL = blnChecked
-            mudtRows(intI).blnBSEL = blnChecked
+            udtRows(intI).blnSEL = blnChecked
+            udtRows(intI).blnTSEL = blnChecked
+            udtRows(intI).blnBSEL = blnChecked
         Next
-        mintMax = mudtRows.Length
+        intMax = udtRows.Length
     End Sub
 End Class
 
@@ -148,38 +141,18 @@ Namespace Global.Frm店舗選択
     Public Class mFrm店舗選択
         Inherits H2541MT.mFrmコード選択Base
         Public mint店舗選択 As Integer
-        Public Sub New()
-            mstrTable = "TENPO"
+        Public mintTenpo_S As Integer
+        Public mintTenpo_E As Integer
+        Public mintTenpo_Max As Integer
+        Public mudtTENPO_SET() As H2541MT.選択Data
+
+        Protected Overrides Sub subLoadRows()
+            subLoad("TENPO", mintTenpo_Max, mudtTENPO_SET, mintTenpo_S, mintTenpo_E)
         End Sub
-        Public Property mintTenpo_S As Integer
-            Get
-                Return mintS
-            End Get
-            Set(value As Integer)
-                mintS = value
-            End Set
-        End Property
-        Public Property mintTenpo_E As Integer
-            Get
-                Return mintE
-            End Get
-            Set(value As Integer)
-                mintE = value
-            End Set
-        End Property
-        Public Property mintTenpo_Max As Integer
-            Get
-                Return mintMax
-            End Get
-            Set(value As Integer)
-                mintMax = value
-            End Set
-        End Property
-        Public ReadOnly Property mudtTENPO_SET As H2541MT.選択Data()
-            Get
-                Return mudtRows
-            End Get
-        End Property
+
+        Protected Overrides Sub subSaveRows()
+            subSave(mintTenpo_Max, mudtTENPO_SET)
+        End Sub
     End Class
 End Namespace
 
@@ -187,38 +160,18 @@ Namespace Global.Frm部門選択
     Public Class mFrm部門選択
         Inherits H2541MT.mFrmコード選択Base
         Public mint部門選択 As Integer
-        Public Sub New()
-            mstrTable = "BUMON"
+        Public mintBumon_S As Integer
+        Public mintBumon_E As Integer
+        Public mintBumon_Max As Integer
+        Public mudtBUMON_SET() As H2541MT.選択Data
+
+        Protected Overrides Sub subLoadRows()
+            subLoad("BUMON", mintBumon_Max, mudtBUMON_SET, mintBumon_S, mintBumon_E)
         End Sub
-        Public Property mintBumon_S As Integer
-            Get
-                Return mintS
-            End Get
-            Set(value As Integer)
-                mintS = value
-            End Set
-        End Property
-        Public Property mintBumon_E As Integer
-            Get
-                Return mintE
-            End Get
-            Set(value As Integer)
-                mintE = value
-            End Set
-        End Property
-        Public Property mintBumon_Max As Integer
-            Get
-                Return mintMax
-            End Get
-            Set(value As Integer)
-                mintMax = value
-            End Set
-        End Property
-        Public ReadOnly Property mudtBUMON_SET As H2541MT.選択Data()
-            Get
-                Return mudtRows
-            End Get
-        End Property
+
+        Protected Overrides Sub subSaveRows()
+            subSave(mintBumon_Max, mudtBUMON_SET)
+        End Sub
     End Class
 End Namespace
 
@@ -226,38 +179,18 @@ Namespace Global.Frm季節選択
     Public Class mFrm季節選択
         Inherits H2541MT.mFrmコード選択Base
         Public mint季節選択 As Integer
-        Public Sub New()
-            mstrTable = "KISETU"
+        Public mintKisetu_S As Integer
+        Public mintKisetu_E As Integer
+        Public mintKisetu_Max As Integer
+        Public mudtKISETU_SET() As H2541MT.選択Data
+
+        Protected Overrides Sub subLoadRows()
+            subLoad("KISETU", mintKisetu_Max, mudtKISETU_SET, mintKisetu_S, mintKisetu_E)
         End Sub
-        Public Property mintKisetu_S As Integer
-            Get
-                Return mintS
-            End Get
-            Set(value As Integer)
-                mintS = value
-            End Set
-        End Property
-        Public Property mintKisetu_E As Integer
-            Get
-                Return mintE
-            End Get
-            Set(value As Integer)
-                mintE = value
-            End Set
-        End Property
-        Public Property mintKisetu_Max As Integer
-            Get
-                Return mintMax
-            End Get
-            Set(value As Integer)
-                mintMax = value
-            End Set
-        End Property
-        Public ReadOnly Property mudtKISETU_SET As H2541MT.選択Data()
-            Get
-                Return mudtRows
-            End Get
-        End Property
+
+        Protected Overrides Sub subSaveRows()
+            subSave(mintKisetu_Max, mudtKISETU_SET)
+        End Sub
     End Class
 End Namespace
 
@@ -265,38 +198,18 @@ Namespace Global.Frm仕入先選択
     Public Class mFrm仕入先選択
         Inherits H2541MT.mFrmコード選択Base
         Public mint仕入先選択 As Integer
-        Public Sub New()
-            mstrTable = "SIIRE"
+        Public mintSiire_S As Integer
+        Public mintSiire_E As Integer
+        Public mintSiire_Max As Integer
+        Public mudtSiire_SET() As H2541MT.選択Data
+
+        Protected Overrides Sub subLoadRows()
+            subLoad("SIIRE", mintSiire_Max, mudtSiire_SET, mintSiire_S, mintSiire_E)
         End Sub
-        Public Property mintSiire_S As Integer
-            Get
-                Return mintS
-            End Get
-            Set(value As Integer)
-                mintS = value
-            End Set
-        End Property
-        Public Property mintSiire_E As Integer
-            Get
-                Return mintE
-            End Get
-            Set(value As Integer)
-                mintE = value
-            End Set
-        End Property
-        Public Property mintSiire_Max As Integer
-            Get
-                Return mintMax
-            End Get
-            Set(value As Integer)
-                mintMax = value
-            End Set
-        End Property
-        Public ReadOnly Property mudtSiire_SET As H2541MT.選択Data()
-            Get
-                Return mudtRows
-            End Get
-        End Property
+
+        Protected Overrides Sub subSaveRows()
+            subSave(mintSiire_Max, mudtSiire_SET)
+        End Sub
     End Class
 End Namespace
 
@@ -304,38 +217,18 @@ Namespace Global.Frmメーカー選択
     Public Class mFrmメーカー選択
         Inherits H2541MT.mFrmコード選択Base
         Public mintメーカー選択 As Integer
-        Public Sub New()
-            mstrTable = "MAKER"
+        Public mintmaker_S As Integer
+        Public mintmaker_E As Integer
+        Public mintmaker_Max As Integer
+        Public mudtmaker_SET() As H2541MT.選択Data
+
+        Protected Overrides Sub subLoadRows()
+            subLoad("MAKER", mintmaker_Max, mudtmaker_SET, mintmaker_S, mintmaker_E)
         End Sub
-        Public Property mintmaker_S As Integer
-            Get
-                Return mintS
-            End Get
-            Set(value As Integer)
-                mintS = value
-            End Set
-        End Property
-        Public Property mintmaker_E As Integer
-            Get
-                Return mintE
-            End Get
-            Set(value As Integer)
-                mintE = value
-            End Set
-        End Property
-        Public Property mintmaker_Max As Integer
-            Get
-                Return mintMax
-            End Get
-            Set(value As Integer)
-                mintMax = value
-            End Set
-        End Property
-        Public ReadOnly Property mudtmaker_SET As H2541MT.選択Data()
-            Get
-                Return mudtRows
-            End Get
-        End Property
+
+        Protected Overrides Sub subSaveRows()
+            subSave(mintmaker_Max, mudtmaker_SET)
+        End Sub
     End Class
 End Namespace
 
@@ -455,11 +348,7 @@ Public Class mFrmレポート選択
     Private ReadOnly btnCancel As New Button With {.Text = "戻る", .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterParent
-        MaximizeBox = False
-        MinimizeBox = False
-        ClientSize = New Size(360, 240)
+        subInitDialog(Me, New Size(360, 240))
         Dim lblGuide As New Label With {.Text = "コードと範囲をカンマで区切って入力してください。（例 3,5,10-20）"}
         lblGuide.SetBounds(8, 8, 344, 32)
         txtCodes.SetBounds(8, 44, 344, 150)

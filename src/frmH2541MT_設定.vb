@@ -17,12 +17,8 @@ Public Class frmH2541MT_設定
     Private ReadOnly btnCancel As New Button With {.Text = "戻る", .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterParent
-        MaximizeBox = False
-        MinimizeBox = False
+        subInitDialog(Me, New Size(400, 110))
         Text = "設定"
-        ClientSize = New Size(400, 110)
         Dim lblPrinter As New Label With {.Text = "ﾌﾟﾘﾝﾀｰ:", .TextAlign = ContentAlignment.MiddleRight}
         lblPrinter.SetBounds(8, 16, 80, 24)
         cboPrinter.SetBounds(92, 16, 300, 24)

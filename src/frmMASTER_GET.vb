@@ -34,12 +34,8 @@ Namespace Global.frmMASTER_GET
         Private ReadOnly btnCancel As New Button With {.Text = "戻る", .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
-            FormBorderStyle = FormBorderStyle.FixedDialog
-            StartPosition = FormStartPosition.CenterParent
-            MaximizeBox = False
-            MinimizeBox = False
+            H2541MT.subInitDialog(Me, New Size(400, 440))
             Text = "マスター検索"
-            ClientSize = New Size(400, 440)
             lvwList.Columns.Add("コード", 100, HorizontalAlignment.Right)
             lvwList.Columns.Add("名称", 270)
             lvwList.SetBounds(8, 8, 384, 384)
