@@ -18,15 +18,6 @@ Namespace Client
             Inner = New NpgsqlConnection(connectionString)
         End Sub
 
-        Public Property ConnectionString As String
-            Get
-                Return Inner.ConnectionString
-            End Get
-            Set(value As String)
-                Inner.ConnectionString = value
-            End Set
-        End Property
-
         Public ReadOnly Property State As ConnectionState
             Get
                 Return Inner.State
@@ -50,9 +41,6 @@ Namespace Client
         Public Property ParameterName As String
         Public Property Value As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(name As String, value As Object)
             ParameterName = name
             Me.Value = value
@@ -70,20 +58,11 @@ Namespace Client
     End Class
 
     Public Class OracleCommand
-        Implements IDisposable
 
         Public Property CommandType As CommandType = CommandType.Text
         Public Property CommandText As String
         Public Property Connection As OracleConnection
         Public ReadOnly Property Parameters As New OracleParameterCollection
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(commandText As String, connection As OracleConnection)
-            Me.CommandText = commandText
-            Me.Connection = connection
-        End Sub
 
         Private Function Prepare() As NpgsqlCommand
             Dim cmd As New NpgsqlCommand(OracleDialect.ToPostgres(CommandText), Connection.Inner)
@@ -97,20 +76,12 @@ Namespace Client
             Return New OracleDataReader(Prepare().ExecuteReader())
         End Function
 
-        Public Function ExecuteScalar() As Object
-            Return Prepare().ExecuteScalar()
-        End Function
-
         Public Function ExecuteNonQuery() As Integer
             Return Prepare().ExecuteNonQuery()
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public Class OracleDataReader
-        Implements IDisposable
 
         Private ReadOnly mReader As DbDataReader
 
@@ -143,10 +114,6 @@ Namespace Client
 
         Public Sub Close()
             mReader.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mReader.Dispose()
         End Sub
     End Class
 
