@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Xml.Serialization
-Imports Oracle.DataAccess.Client
-
 ''' <summary>
 ''' The settings file INI\初期設定.xml beside the program. Every value is kept as text, as it stands in
 ''' the file.

@@ -1,6 +1,3 @@
-Imports System.Drawing.Printing
-Imports Oracle.DataAccess.Client
-
 ''' <summary>Small shared helpers of the screen: staff list, codes typed as text, printer, calendar.</summary>
 Module ModHelpers
 

@@ -1,5 +1,3 @@
-Imports Oracle.DataAccess.Client
-
 ''' <summary>
 ''' What every master class holds: the shared connection and DB helper, and one parameterised read.
 ''' </summary>

@@ -1,5 +1,3 @@
-Imports Oracle.DataAccess.Client
-
 ''' <summary>
 ''' The ticked-list dialog the selection forms share: the rows in a list with tick boxes, 確定 (OK) and
 ''' 戻る (cancel). OK sets mblnOutFlag; cancel leaves it False and the rows as they were.

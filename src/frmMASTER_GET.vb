@@ -1,5 +1,3 @@
-Imports Oracle.DataAccess.Client
-
 Namespace Global.frmMASTER_GET
 
     ''' <summary>

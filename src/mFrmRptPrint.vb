@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GrapeCity.ActiveReports.Document
-Imports GrapeCity.ActiveReports.Document.Section
 
 ''' <summary>
 ''' 帳票出力（商品分析管理表）。gdtbMain を CSV と同じ並び・書式で A4 横に割り付け、gintPrintType に

@@ -1,6 +1,5 @@
 ' Stand-in for the sibling program H8410MT's product-detail form: it lists the items (JAN, name,
 ' colour, size) of one maker's part number from the item master.
-Imports Oracle.DataAccess.Client
 
 Public Class frmH8410MT
     Inherits Form

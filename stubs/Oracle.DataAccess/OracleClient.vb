@@ -1,7 +1,5 @@
 ' Stand-in for the Oracle client (Oracle.DataAccess.Client). It hands every call on to Npgsql, so the
 ' program runs against PostgreSQL; Oracle's SQL dialect is rewritten by OracleDialect before it runs.
-Imports System.Data.Common
-Imports Npgsql
 
 Namespace Client
 

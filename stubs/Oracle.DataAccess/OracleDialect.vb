@@ -8,8 +8,6 @@
 '   after the other FROM items, which are chained with CROSS JOIN. Those conditions leave the
 '   WHERE, and an empty WHERE is dropped. Blocks without (+) are left as written.
 ' -- line comments are dropped; '...' strings are never looked into.
-Imports System.Text
-Imports System.Text.RegularExpressions
 
 Namespace Client
 

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>Grid actions after F12: sort by heading, product picture, product detail, F9 price change.</summary>
 Public Class GridTests
     Implements IDisposable

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>F8 CSV, the settings dialog, what F1 writes back; F5/F6/F7 reports.</summary>
 Public Class OutputTests
     Implements IDisposable

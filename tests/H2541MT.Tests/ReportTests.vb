@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>F5 preview, F6 print, F7 PDF of a result of 30 rows (13 rows a page: 3 pages).</summary>
 Public Class ReportTests
     Implements IDisposable

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports Oracle.DataAccess.Client
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
