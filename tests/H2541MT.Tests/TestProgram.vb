@@ -106,7 +106,9 @@ Public Class DialogAnswerer
                 Messages.Add(If(field Is Nothing, frm.Text, CStr(field.GetValue(frm))))
                 frm.Close()
             ElseIf mAnswer IsNot Nothing Then
-                mAnswer(frm)
+                ' Answered after this tick: Mono does not tick a timer again while its Tick runs, so a
+                ' message box the answer opens (e.g. a refused 確定) would never be closed.
+                frm.BeginInvoke(mAnswer, frm)
             Else
                 frm.Close()
             End If
