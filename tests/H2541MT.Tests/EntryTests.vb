@@ -1,17 +1,7 @@
 ''' <summary>Buyer and sales-period entry: name lookup, staff picker and list, date input, calendar, F3.</summary>
 Public Class EntryTests
-    Implements IDisposable
+    Inherits ProgramTest
 
-    Private ReadOnly frm As ProductAnalysisForm
-
-    Public Sub New()
-        ResetDatabase()
-        frm = StartProgram()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
-    End Sub
 
     Private Function Validate() As DialogAnswerer
         Dim answerer As New DialogAnswerer

@@ -3,21 +3,11 @@
 ''' the F12 search of the sample data for 2026/11 (four items: blouse S and M, shirt, towel).
 ''' </summary>
 Public Class FilterTests
-    Implements IDisposable
+    Inherits ProgramTest
 
     Private Const BlouseS As Long = 4900000000011L, BlouseM As Long = 4900000000028L
     Private Const Shirt As Long = 4900000000035L, Towel As Long = 4900000000042L
 
-    Private ReadOnly frm As ProductAnalysisForm
-
-    Public Sub New()
-        ResetDatabase()
-        frm = StartProgram()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
-    End Sub
 
     ''' <summary>Clicks the main form's 選択 button; the dialog that opens is handed to answer.</summary>
     Private Shared Function Choose(btn As Button, answer As Action(Of Form)) As DialogAnswerer

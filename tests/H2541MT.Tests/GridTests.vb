@@ -1,17 +1,7 @@
 ''' <summary>Grid actions after F12: sort by heading, product picture, product detail, F9 price change.</summary>
 Public Class GridTests
-    Implements IDisposable
+    Inherits ProgramTest
 
-    Private frm As ProductAnalysisForm
-
-    Public Sub New()
-        ResetDatabase()
-        frm = StartProgram()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
-    End Sub
 
     Private Sub ClickGrid(x As Integer, y As Integer, Optional clicks As Integer = 1)
         Dim args As New MouseEventArgs(MouseButtons.Left, clicks, x, y, 0)
@@ -44,8 +34,7 @@ Public Class GridTests
             bmp.Save(folder & "10/BL-100.jpg", Imaging.ImageFormat.Jpeg)
         End Using
         ExecSql("INSERT INTO SNAME (KAISYA, MAIN, SUB, NM, NM2, VALUE1, VALUE2) VALUES (1, 999, 329, '', '" & folder & "', 0, 0)")
-        frm.Dispose()
-        frm = StartProgram()
+        Restart()
         Search(frm)
         Assert.Equal(folder & "10\BL-100.jpg", frm.PictureBox1.ImageLocation)
         Assert.True(WaitFor(Function() frm.PictureBox1.Image IsNot Nothing AndAlso frm.PictureBox1.Image.Width = 40))

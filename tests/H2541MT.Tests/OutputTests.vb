@@ -1,22 +1,15 @@
 ''' <summary>F8 CSV, the settings dialog, what F1 writes back; F5/F6/F7 reports.</summary>
 Public Class OutputTests
-    Implements IDisposable
+    Inherits ProgramTest
 
-    Private frm As ProductAnalysisForm
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "h2541mt-out")
 
     Public Sub New()
-        ResetDatabase()
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Directory.CreateDirectory(folder)
-        frm = StartProgram()
         ' A result of two rows in both output units: supplier 200's items (SH-200, TW-900).
         gudt検索条件.intSiire_Sel = 1
         gudt検索条件.strSIIRE_CD = "200"
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
     End Sub
 
     Private Function ExportCsv(filePath As String) As String()
@@ -74,8 +67,7 @@ Public Class OutputTests
                                     Find(Of ComboBox)(dialog).SelectedItem = printers.Last()
                                     Press(dialog, "保存")
                                 End Sub).Run(Sub() ShiftKey(frm, 17))
-        frm.Dispose()
-        frm = StartProgram()
+        Restart()
         Assert.Equal(printers.Last(), frm.lblPrinter.Text)
         Assert.Equal(printers.Last(), gstrPrinterNm)
     End Sub

@@ -1,20 +1,12 @@
 ''' <summary>F5 preview, F6 print, F7 PDF of a result of 30 rows (13 rows a page: 3 pages).</summary>
 Public Class ReportTests
-    Implements IDisposable
-
-    Private ReadOnly frm As ProductAnalysisForm
+    Inherits ProgramTest
 
     Public Sub New()
-        ResetDatabase()
-        ExecSql("INSERT INTO SYOHN (KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, MAKER, SIIRE, TANTO, CLASS, REPOT) " &
+        MyBase.New("INSERT INTO SYOHN (KAISYA, TENPO, CD, NM, HINBAN, COLONO, SIZENO, MAKER, SIIRE, TANTO, CLASS, REPOT) " &
                 "SELECT 1, 1, 4900000001000 + g, 'テスト' || g, 'TS-' || g, 0, 0, 10, 100, 1, 1, 1 FROM generate_series(1, 26) g;" &
                 "INSERT INTO URTZM (KAISYA, TENPO, JAN, S_DATE, KUBN, KOSU, DKEI, URKEI, UKEI, NEBK, MAKER, SIIRE, KISETU, BUMON, HINBAN) " &
                 "SELECT 1, 1, 4900000001000 + g, 20261110, 1, 1, 100, 200, 200, 0, 10, 100, 1, 1, 'TS-' || g FROM generate_series(1, 26) g")
-        frm = StartProgram()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
     End Sub
 
     <Fact>

@@ -1,17 +1,7 @@
 ''' <summary>F12: the analysis table of the sample data for 2026/11, by the given SQL and formulas.</summary>
 Public Class SearchTests
-    Implements IDisposable
+    Inherits ProgramTest
 
-    Private ReadOnly frm As ProductAnalysisForm
-
-    Public Sub New()
-        ResetDatabase()
-        frm = StartProgram()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        frm.Dispose()
-    End Sub
 
     Private Function Search(from As String, [to] As String) As DialogAnswerer
         frm.txt売上期間_F.Text = from
@@ -73,23 +63,16 @@ Public Class SearchTests
         ExecSql("UPDATE SYOHN SET TENPO = 0 WHERE TENPO = 1; DELETE FROM SYOHN WHERE TENPO = 2;" &
                 "INSERT INTO SNAME (KAISYA, MAIN, SUB, NM, NM2, VALUE1, VALUE2) VALUES " &
                 "(1, 999, 40, '', '', 1, 0), (1, 999, 49, '', '', 1, 0), (1, 999, 50, '', '', 1, 0), (1, 999, 97, '', '', 1, 0), (1, 999, 330, '', '', 1, 0)")
-        frm.Dispose()
-        Dim frm2 = StartProgram()
-        Try
-            frm2.rbn_数量.Checked = True
-            frm2.txt売上期間_F.Text = "2026/11/01"
-            frm2.txt売上期間_T.Text = "2026/11/30"
-            Call New DialogAnswerer().Run(Sub() frm2.CntFP.cntFkey_Down_Chk(12))
-            Assert.Equal(3, gdtbMain.Rows.Count)                     ' the towel's department (ZKUBN 2) is left out
-            Dim r = Row("JAN", 4900000000011L)
-            Assert.Equal("ブラウス RED S", r("JAN_NM"))
-            Assert.Equal(100, r("MAKER"))
-            ' Quantity basis: turnover 12*365 / ((8+16)/2*255), stock days 16*30/10; sales share of 23500.
-            Assert.Equal({8D, 1.4D, 48D, 51.064D}, Nums(r, "KISYU_ZAIKO", "ZAIKO_KAITENRITSU", "ZAIKO_NISSU", "KOSEI_URIAGE"))
-            Assert.Equal("仕入先", frm2.mrsMEISAI.ColumnHeaders(0).Cells("ColumnHeaderCellMaker").Value)
-        Finally
-            frm2.Dispose()
-        End Try
+        Restart()
+        frm.rbn_数量.Checked = True
+        Search("2026/11/01", "2026/11/30")
+        Assert.Equal(3, gdtbMain.Rows.Count)                     ' the towel's department (ZKUBN 2) is left out
+        Dim r = Row("JAN", 4900000000011L)
+        Assert.Equal("ブラウス RED S", r("JAN_NM"))
+        Assert.Equal(100, r("MAKER"))
+        ' Quantity basis: turnover 12*365 / ((8+16)/2*255), stock days 16*30/10; sales share of 23500.
+        Assert.Equal({8D, 1.4D, 48D, 51.064D}, Nums(r, "KISYU_ZAIKO", "ZAIKO_KAITENRITSU", "ZAIKO_NISSU", "KOSEI_URIAGE"))
+        Assert.Equal("仕入先", frm.mrsMEISAI.ColumnHeaders(0).Cells("ColumnHeaderCellMaker").Value)
     End Sub
 
     <Fact>

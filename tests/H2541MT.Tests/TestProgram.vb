@@ -168,3 +168,27 @@ Public Module UserActions
     End Sub
 
 End Module
+
+''' <summary>A test class whose tests each start the program on a fresh database with the sample data.</summary>
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Protected frm As ProductAnalysisForm
+
+    ''' <summary>setupSql, when given, changes the sample data before the start.</summary>
+    Protected Sub New(Optional setupSql As String = Nothing)
+        ResetDatabase()
+        If setupSql IsNot Nothing Then ExecSql(setupSql)
+        frm = StartProgram()
+    End Sub
+
+    ''' <summary>Ends this run and starts the program again (the options are read at the start).</summary>
+    Protected Sub Restart()
+        frm.Dispose()
+        frm = StartProgram()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        frm.Dispose()
+    End Sub
+End Class
