@@ -133,7 +133,6 @@ Public Class mFrmRptPrint
     Private Sub subＰＤＦ出力()
         Dim strFile As String = If(gobjCommDB.mstrCSV_Write_File_Name, "").Trim
         Try
-            If strFile = "" Then Throw New ArgumentException("ファイル名がありません。")
             Dim pdf As New GrapeCity.ActiveReports.Export.Pdf.Section.PdfExport
             pdf.Export(mDoc, strFile)
         Catch ex As Exception

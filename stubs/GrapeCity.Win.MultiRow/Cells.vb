@@ -279,10 +279,6 @@ Public Class CellCollection
         End Get
     End Property
 
-    Protected Overrides Sub InsertItem(index As Integer, item As Cell)
-        If item Is Nothing Then Throw New ArgumentNullException(NameOf(item))
-        MyBase.InsertItem(index, item)
-    End Sub
 End Class
 
 Public Class CellEventArgs

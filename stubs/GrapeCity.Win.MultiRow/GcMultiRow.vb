@@ -11,7 +11,6 @@ Public Class GcMultiRow
     Private _list As IList                      ' the bound records (a DataView for a DataTable)
     Private _props As PropertyDescriptorCollection
     Private _bindingList As IBindingList        ' _list, when it reports changes
-    Private _unboundCount As Integer            ' rows made by setting RowCount without a DataSource
     Private ReadOnly _records As New List(Of Row)
     Private _dirty As Boolean                   ' _records must be rebuilt from _list
     Private _pendingRefresh As Boolean
@@ -57,10 +56,9 @@ Public Class GcMultiRow
         End Get
         Set(value As Object)
             Dim list = If(value Is Nothing, Nothing, TryCast(ListBindingHelper.GetList(value), IList))
-            If value IsNot Nothing AndAlso list Is Nothing Then Throw New ArgumentException("DataSource must be a list or a DataTable.", NameOf(value))
             If _bindingList IsNot Nothing Then RemoveHandler _bindingList.ListChanged, AddressOf OnListChanged
             _dataSource = value
-            _list = list : _props = Nothing : _bindingList = Nothing : _unboundCount = 0
+            _list = list : _props = Nothing : _bindingList = Nothing
             If list IsNot Nothing Then
                 _props = ListBindingHelper.GetListItemProperties(_list)
                 _bindingList = TryCast(_list, IBindingList)
@@ -70,25 +68,14 @@ Public Class GcMultiRow
         End Set
     End Property
 
-    ''' <summary>Number of records. Setting 0 clears them (and unbinds); other values make unbound template rows.</summary>
+    ''' <summary>Number of records. Setting it (to 0) clears them and unbinds.</summary>
     Public Property RowCount As Integer
         Get
             EnsureRows()
             Return _records.Count
         End Get
         Set(value As Integer)
-            If value < 0 Then Throw New ArgumentOutOfRangeException(NameOf(value))
-            If _list IsNot Nothing Then
-                If value <> 0 Then Throw New InvalidOperationException("RowCount can only be set to 0 while a DataSource is bound.")
-                DataSource = Nothing
-                Return
-            End If
-            Dim had = _current >= 0
-            _unboundCount = value
-            _dirty = True
-            EnsureRows()
-            If had AndAlso _current < 0 Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
-            RefreshLayout()
+            DataSource = Nothing
         End Set
     End Property
 
@@ -163,9 +150,9 @@ Public Class GcMultiRow
         _dirty = False
         _records.Clear()
         If _template IsNot Nothing Then
-            Dim n = If(_list IsNot Nothing, _list.Count, _unboundCount)
+            Dim n = If(_list IsNot Nothing, _list.Count, 0)
             For i = 0 To n - 1
-                _records.Add(MakeRecord(If(_list IsNot Nothing, _list(i), Nothing)))
+                _records.Add(MakeRecord(_list(i)))
             Next
         End If
         Dim old = _current
@@ -180,7 +167,7 @@ Public Class GcMultiRow
         Dim r As New Row() With {.Name = t.Name, .Height = t.Height, .Width = t.Width, .Border = t.Border}
         For Each c In t.Cells
             Dim v = c.Value
-            If item IsNot Nothing AndAlso Not String.IsNullOrEmpty(c.DataField) Then
+            If Not String.IsNullOrEmpty(c.DataField) Then
                 Dim pd = _props.Find(c.DataField, True)
                 v = If(pd Is Nothing, Nothing, pd.GetValue(item))
             End If

@@ -39,10 +39,6 @@ Public Class ColumnHeaderSectionCollection
         Next
     End Sub
 
-    Protected Overrides Sub InsertItem(index As Integer, item As ColumnHeaderSection)
-        If item Is Nothing Then Throw New ArgumentNullException(NameOf(item))
-        MyBase.InsertItem(index, item)
-    End Sub
 End Class
 
 ''' <summary>A grid layout: a Row (the cells of one record) and the column header sections above it.</summary>
