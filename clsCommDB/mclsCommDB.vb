@@ -39,6 +39,8 @@ Public Class Xml初期設定Data
     Public Xml伝票変更Pass As String = "0"
     Public Xml伝票削除Pass As String = "0"
     Public Xml下代表示 As String = "0"
+    Public XmlSYS_TYPE As String = "0"
+    Public XmlSYSTEM_DIR As String = ""
 End Class
 
 ''' <summary>
@@ -76,6 +78,8 @@ Public Class mclsCommDB
             Using sr As New StreamReader(mstrPATH & C_初期設定_File)
                 Xml初期設定 = CType(mSerializer.Deserialize(sr), Xml初期設定Data)
             End Using
+            gintSYS_TYPE = CInt(Xml初期設定.XmlSYS_TYPE)
+            mstrSYSTEM_DIR = Xml初期設定.XmlSYSTEM_DIR
             Return True
         Catch ex As Exception
             Return False
@@ -179,7 +183,7 @@ Public Class mclsCommDB
     Public Function pfcCSV_Write_Item(ByVal strPGMID As String, ByVal blnAppend As Boolean, ByVal strData As String) As Boolean
         Try
             Using sw As New StreamWriter(mstrCSV_Write_File_Name, blnAppend, mShift_JIS)
-                sw.WriteLine(strData)
+                sw.Write(strData & vbCrLf)
             End Using
             Return True
         Catch ex As Exception

@@ -142,7 +142,8 @@ Namespace Global.NnsTextBox
 
     ''' <summary>
     ''' The input box: dates (yyyymmdd or yyyy/MM/dd, shown as yyyy/MM/dd) or numbers within
-    ''' NnsMinValue..NnsMaxValue, checked on leaving; Enter moves on; the text is selected on entry.
+    ''' NnsMinValue..NnsMaxValue with at most NnsDecimal decimals, checked on leaving; Enter moves on;
+    ''' the text is selected on entry.
     ''' </summary>
     Public Class NnsTextBox
         Inherits TextBox
@@ -200,7 +201,7 @@ Namespace Global.NnsTextBox
                 Return True
             End If
             Dim decValue As Decimal
-            If Not Decimal.TryParse(strText, decValue) Then Return False
+            If Not Decimal.TryParse(strText, decValue) OrElse decValue <> Math.Round(decValue, NnsDecimal) Then Return False
             Return decValue >= NnsMinValue AndAlso decValue <= NnsMaxValue
         End Function
 

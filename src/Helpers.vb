@@ -56,6 +56,15 @@ Module ModHelpers
         End Using
     End Sub
 
+    ''' <summary>Makes a form a fixed-size dialog centred on its owner.</summary>
+    Public Sub subInitDialog(ByVal frm As Form, ByVal sizClient As Size)
+        frm.FormBorderStyle = FormBorderStyle.FixedDialog
+        frm.StartPosition = FormStartPosition.CenterParent
+        frm.MaximizeBox = False
+        frm.MinimizeBox = False
+        frm.ClientSize = sizClient
+    End Sub
+
 End Module
 
 Partial Public Class ProductAnalysisForm
@@ -109,16 +118,3 @@ Namespace Global.FrmMCalendar
     End Class
 
 End Namespace
-
-Partial Module ModHelpers
-
-    ''' <summary>Makes a form a fixed-size dialog centred on its owner.</summary>
-    Public Sub subInitDialog(ByVal frm As Form, ByVal sizClient As Size)
-        frm.FormBorderStyle = FormBorderStyle.FixedDialog
-        frm.StartPosition = FormStartPosition.CenterParent
-        frm.MaximizeBox = False
-        frm.MinimizeBox = False
-        frm.ClientSize = sizClient
-    End Sub
-
-End Module

@@ -1,5 +1,3 @@
-Imports System.Drawing.Printing
-
 ''' <summary>
 ''' The settings of this screen's definition file INI\H2541MT_商品分析管理表.xml: the printer. 保存 writes
 ''' the file; the next start uses it.

@@ -1,7 +1,3 @@
-Option Strict Off
-Option Explicit On
-
-
 ''' <summary>
 ''' 帳票出力（商品分析管理表）。gdtbMain を CSV と同じ並び・書式で A4 横に割り付け、gintPrintType に
 ''' 従って 1)プレビュー 2)印刷 3)ＰＤＦ出力 を行う。印刷とＰＤＦは終わると自分で閉じる。

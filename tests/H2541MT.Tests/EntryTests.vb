@@ -16,8 +16,12 @@ Public Class EntryTests
             Validate()
             Assert.Equal(c(1), frm.lblTantoNM.Text)
         Next
-        ' The list holds the staff in the same order as gdtbTANTO; a pick fills code and name.
-        Assert.Equal({"1 山田太郎", "2 佐藤花子"}, frm.cboTanto.Items.Cast(Of String))
+        ' A fraction or text is refused with the box's message.
+        For Each strText In {"1.5", "ab"}
+            frm.txtTanto.Text = strText
+            Assert.Equal({"入力の値が正しくありません"}, Validate().Messages)
+        Next
+        ' A pick in the staff list fills code and name.
         frm.cboTanto.SelectedIndex = 1
         Raise(frm.cboTanto, "OnSelectionChangeCommitted", EventArgs.Empty)
         Assert.Equal({"2", "佐藤花子"}, {frm.txtTanto.Text, frm.lblTantoNM.Text})

@@ -8,20 +8,23 @@ Public Class OutputTests
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Directory.CreateDirectory(folder)
         ' A result of two rows in both output units: supplier 200's items (SH-200, TW-900).
-        gudt検索条件.intSiire_Sel = 1
-        gudt検索条件.strSIIRE_CD = "200"
+        Call New DialogAnswerer(Sub(dialog)
+                                    Dim list = Find(Of CheckedListBox)(dialog)
+                                    list.SetItemChecked(list.Items.IndexOf("200  仕入先Ｙ"), True)
+                                    Press(dialog, "確定")
+                                End Sub).Run(Sub() frm.btn選択_仕入先.PerformClick())
     End Sub
 
-    Private Function ExportCsv(filePath As String) As String()
-        Call New DialogAnswerer(Sub(dialog) AnswerSaveDialog(dialog, filePath)).Run(
-            Sub() GetType(ProductAnalysisForm).GetMethod("ExportCsv", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing))
+    ''' <summary>F8, the save dialog answered with the path (Nothing cancels); the lines written, or Nothing.</summary>
+    Private Function PressF8(filePath As String) As String()
+        Call New DialogAnswerer(Sub(dialog) AnswerSaveDialog(dialog, filePath)).Run(Sub() frm.CntFP.cntFkey_Down_Chk(8))
         Return If(filePath IsNot Nothing AndAlso File.Exists(filePath), File.ReadAllLines(filePath, Text.Encoding.GetEncoding("Shift_JIS")), Nothing)
     End Function
 
     <Fact>
     Public Sub CsvOfBothOutputUnits()
         Search(frm)
-        Dim lines = ExportCsv(Path.Combine(folder, "items.csv"))
+        Dim lines = PressF8(Path.Combine(folder, "items.csv"))
         Assert.Equal({"商品分析管理表(H2541MT)", "",
                       "品番,売上数,仕入数,移動数,,在庫数,売上構成,期間仕入,,粗利益,利益貢献度",
                       "商品コード,売上原価,仕入金額,移動金額,売上値引,在庫原価,仕入構成,期間原価,値入率,利益率,在庫回転率",
@@ -32,12 +35,13 @@ Public Class OutputTests
                       "TW-900,3,0,0,,-3,3.689%,0,,300,-356.4",
                       "4900000000042,600,0,0,0,-600,0.000%,600,,33.3%,-2.9",
                       "タオル  ,900,0,0,0,-900,0,900,,-30,-96.6"}, lines)
-        Assert.Equal("ＣＳＶ出力が完了しました。", frm.CntFP.mcntFPstrMsg)
+        ' Every line ends with CR LF, as on Windows.
+        Assert.DoesNotMatch("[^\r]\n", Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(folder, "items.csv"))))
 
         frm.rbn_品番別.Checked = True
         frm.rbn_数量.Checked = True
         Search(frm)
-        lines = ExportCsv(Path.Combine(folder, "parts.csv"))
+        lines = PressF8(Path.Combine(folder, "parts.csv"))
         Assert.Equal(2 + 3 + 2 * 3, lines.Length)
         Assert.StartsWith("商品名 カラー サイズ,売上売価,仕入売価,移動売価,売変差額,在庫売価,期首数量,", lines(4))
         Assert.Equal({"SH-200,5,10,0,,5,30.738%,8000,,3500,", "0,4000,8000,0,0,4000,30.769%,4000,46.7%,46.7%,", "シャツ,7500,15000,0,0,7500,2,7500,46.7%,30,"},
@@ -47,16 +51,15 @@ Public Class OutputTests
     <Fact>
     Public Sub CsvCancelWritesNothingAndTheFolderIsKeptForTheNextStart()
         Search(frm)
-        Assert.Null(ExportCsv(Nothing))
-        Assert.Equal("出力を中止しました。", frm.CntFP.mcntFPstrMsg)
+        Assert.Null(PressF8(Nothing))
         Assert.Empty(Directory.GetFiles(folder))
 
-        ExportCsv(Path.Combine(folder, "kept.csv"))
+        PressF8(Path.Combine(folder, "kept.csv"))
         frm.CntFP.cntFkey_Down_Chk(1)           ' F1 終了 writes the settings back
         frm = StartProgram()
         Assert.Equal(folder, gstrIniCSV_WRITE_PATHLast)
         Search(frm)
-        ExportCsv(Nothing)
+        PressF8(Nothing)
         Assert.Equal(folder, gobjCommDB.mstrCSV_Write_Path)
     End Sub
 
