@@ -9,23 +9,17 @@ Public Class mFrm選択Base
     Public mstr名称 As String = ""
 
     Protected ReadOnly lstSelect As New CheckedListBox With {.CheckOnClick = True, .IntegralHeight = False}
-    Private ReadOnly btnAll As New Button With {.Text = "全選択"}
-    Private ReadOnly btnNone As New Button With {.Text = "全解除"}
     Private ReadOnly btnOK As New Button With {.Text = "確定"}
     Private ReadOnly btnCancel As New Button With {.Text = "戻る", .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         subInitDialog(Me, New Size(360, 440))
         lstSelect.SetBounds(8, 8, 344, 384)
-        btnAll.SetBounds(8, 400, 80, 30)
-        btnNone.SetBounds(92, 400, 80, 30)
         btnOK.SetBounds(188, 400, 80, 30)
         btnCancel.SetBounds(272, 400, 80, 30)
-        Controls.AddRange(New Control() {lstSelect, btnAll, btnNone, btnOK, btnCancel})
+        Controls.AddRange(New Control() {lstSelect, btnOK, btnCancel})
         AcceptButton = btnOK
         CancelButton = btnCancel
-        AddHandler btnAll.Click, Sub() subCheckAll(True)
-        AddHandler btnNone.Click, Sub() subCheckAll(False)
         AddHandler btnOK.Click, AddressOf btnOK_Click
     End Sub
 
@@ -49,12 +43,6 @@ Public Class mFrm選択Base
         subSaveRows()
         mblnOutFlag = True
         DialogResult = DialogResult.OK
-    End Sub
-
-    Private Sub subCheckAll(ByVal blnCheck As Boolean)
-        For intI As Integer = 0 To lstSelect.Items.Count - 1
-            lstSelect.SetItemChecked(intI, blnCheck)
-        Next
     End Sub
 
     ''' <summary>Adds one list line "code name" with its tick.</summary>

@@ -1,8 +1,5 @@
 Namespace Global.cls共通
 
-    Public Class ConstCls
-    End Class
-
     ''' <summary>
     ''' Business calendar: months close on mint締日 (0 or 28 and over: month end) and the business year
     ''' starts with month mint期首. With closing day 20 and 期首 4, April runs 03/21-04/20 and the year

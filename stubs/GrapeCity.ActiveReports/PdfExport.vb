@@ -11,11 +11,11 @@ Namespace Export.Pdf.Section
 
         Public Sub Export(document As SectionDocument, filePath As String)
             Using fs As New FileStream(filePath, FileMode.Create, FileAccess.Write)
-                Export(document, fs)
+                Write(document, fs)
             End Using
         End Sub
 
-        Public Sub Export(document As SectionDocument, stream As Stream)
+        Private Shared Sub Write(document As SectionDocument, stream As Stream)
             Dim w As New PdfWriter(stream)
             Dim intPages = document.Pages.Count
             ' Objects: 1 catalog, 2 page tree, 3 info, then page, contents and image for each page.

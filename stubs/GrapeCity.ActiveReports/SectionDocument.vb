@@ -11,12 +11,11 @@ Namespace Document
         Public ReadOnly Property Printer As New Section.Printer
 
         ''' <summary>
-        ''' Prints every page to Printer.PrinterName, or the default printer when it is empty.
-        ''' Returns False when there is no such printer or the dialog is cancelled; other printing
-        ''' errors are thrown. The printing is done on the calling thread.
+        ''' Prints every page to Printer.PrinterName, or the default printer when it is empty, with
+        ''' no dialogs, on the calling thread. Returns False when there is no such printer; other
+        ''' printing errors are thrown.
         ''' </summary>
         Public Function Print(showPrintDialog As Boolean, showStatusDialog As Boolean, usePrintingThread As Boolean) As Boolean
-            If Pages.Count = 0 Then Return False
             ' Mono takes an unknown printer name as valid and then fails inside Print.
             Dim installed = PrinterSettings.InstalledPrinters.Cast(Of String)()
             If Not installed.Any(Function(n) String.IsNullOrEmpty(Printer.PrinterName) OrElse
@@ -25,35 +24,14 @@ Namespace Document
             Using pd As New PrintDocument
                 pd.DocumentName = If(Name = "", "Report", Name)
                 If Not String.IsNullOrEmpty(Printer.PrinterName) Then pd.PrinterSettings.PrinterName = Printer.PrinterName
-                If showPrintDialog Then
-                    Using dlg As New PrintDialog With {.Document = pd, .UseEXDialog = True}
-                        If dlg.ShowDialog() <> DialogResult.OK Then Return False
-                    End Using
-                End If
                 If Not pd.PrinterSettings.IsValid Then Return False
-                Printer.PrinterSettings = pd.PrinterSettings
 
+                ' Paper the size of the page, upright. With Landscape set, CUPS turns every page after
+                ' the first the wrong way.
                 Dim first = Pages(0)
-                If Type.GetType("Mono.Runtime") IsNot Nothing Then
-                    ' Mono: paper the size of the page, upright. With Landscape set, CUPS turns every
-                    ' page after the first the wrong way.
-                    pd.DefaultPageSettings.Landscape = False
-                    pd.DefaultPageSettings.PaperSize = New PaperSize("Page", CInt(first.Width * 100), CInt(first.Height * 100))
-                Else
-                    pd.DefaultPageSettings.Landscape = first.Width > first.Height
-                    For Each ps As PaperSize In pd.PrinterSettings.PaperSizes
-                        If Math.Abs(Math.Min(ps.Width, ps.Height) - Math.Min(first.Width, first.Height) * 100) < 3 AndAlso
-                           Math.Abs(Math.Max(ps.Width, ps.Height) - Math.Max(first.Width, first.Height) * 100) < 3 Then
-                            pd.DefaultPageSettings.PaperSize = ps
-                            Exit For
-                        End If
-                    Next
-                End If
-                If showStatusDialog Then
-                    pd.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController)
-                Else
-                    pd.PrintController = New StandardPrintController
-                End If
+                pd.DefaultPageSettings.Landscape = False
+                pd.DefaultPageSettings.PaperSize = New PaperSize("Page", CInt(first.Width * 100), CInt(first.Height * 100))
+                pd.PrintController = New StandardPrintController
 
                 ' Each page goes to the printer as one image: Mono draws printed text too large.
                 AddHandler pd.PrintPage,
@@ -88,8 +66,6 @@ Namespace Document.Section
     ''' <summary>The printer a document goes to. An empty name means the default printer.</summary>
     Public Class Printer
         Public Property PrinterName As String = ""
-        ''' <summary>The settings used by the last Print, or Nothing before it.</summary>
-        Public Property PrinterSettings As PrinterSettings
     End Class
 
     Public Enum TextAlignment

@@ -2,15 +2,9 @@
 ' the enums the program's template uses, and the cell event arguments. Written from how the callers use it.
 
 Public Enum MultiRowContentAlignment
-    TopLeft
-    TopCenter
-    TopRight
     MiddleLeft
     MiddleCenter
     MiddleRight
-    BottomLeft
-    BottomCenter
-    BottomRight
 End Enum
 
 Public Enum TextEffect

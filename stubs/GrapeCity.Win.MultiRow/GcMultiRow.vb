@@ -398,8 +398,7 @@ Public Class GcMultiRow
 
     Private Shared Function TextFlags(st As CellStyle) As TextFormatFlags
         Dim a = st.TextAlign.ToString()
-        Dim f = TextFormatFlags.NoPrefix Or TextFormatFlags.PreserveGraphicsClipping
-        f = f Or If(a.StartsWith("Top"), TextFormatFlags.Top, If(a.StartsWith("Bottom"), TextFormatFlags.Bottom, TextFormatFlags.VerticalCenter))
+        Dim f = TextFormatFlags.NoPrefix Or TextFormatFlags.PreserveGraphicsClipping Or TextFormatFlags.VerticalCenter
         f = f Or If(a.EndsWith("Left"), TextFormatFlags.Left, If(a.EndsWith("Right"), TextFormatFlags.Right, TextFormatFlags.HorizontalCenter))
         Return f Or If(st.WordWrap = MultiRowTriState.True, TextFormatFlags.WordBreak, TextFormatFlags.SingleLine)
     End Function

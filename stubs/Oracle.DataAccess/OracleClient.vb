@@ -4,7 +4,6 @@
 Namespace Client
 
     Public Class OracleConnection
-        Implements IDisposable
 
         Friend ReadOnly Inner As NpgsqlConnection
 
@@ -28,10 +27,6 @@ Namespace Client
 
         Public Sub Close()
             Inner.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Inner.Dispose()
         End Sub
     End Class
 
@@ -72,10 +67,6 @@ Namespace Client
 
         Public Function ExecuteReader() As OracleDataReader
             Return New OracleDataReader(Prepare().ExecuteReader())
-        End Function
-
-        Public Function ExecuteNonQuery() As Integer
-            Return Prepare().ExecuteNonQuery()
         End Function
     End Class
 

@@ -64,13 +64,13 @@ Namespace Client
                 End If
             End While
 
-            ' Each SELECT runs to the next UNION / INTERSECT / EXCEPT / MINUS of this level.
+            ' Each SELECT runs to the next UNION of this level.
             Dim sb As New StringBuilder
             Dim k = 0
             While k < p.Count
                 If p(k).IsWord("SELECT") Then
                     Dim e = k + 1
-                    While e < p.Count AndAlso Not p(e).IsWord("UNION", "INTERSECT", "EXCEPT", "MINUS")
+                    While e < p.Count AndAlso Not p(e).IsWord("UNION")
                         e += 1
                     End While
                     sb.Append(Block(p.GetRange(k, e - k)))
@@ -88,7 +88,7 @@ Namespace Client
             Dim f = b.FindIndex(Function(x) x.IsWord("FROM"))
             Dim w = If(f < 0, -1, b.FindIndex(f, Function(x) x.IsWord("WHERE")))
             If w < 0 OrElse Not b.Skip(w).Any(Function(x) x.Kind = "o") Then Return Text(b, False)
-            Dim e = b.FindIndex(w, Function(x) x.IsWord("GROUP", "ORDER", "HAVING"))
+            Dim e = b.FindIndex(w, Function(x) x.IsWord("GROUP", "ORDER"))
             If e < 0 Then e = b.Count
 
             ' FROM items, split at the commas of this level; an item's alias is its last word.
@@ -101,7 +101,6 @@ Namespace Client
             Dim conds As New List(Of List(Of Piece)) From {New List(Of Piece)}
             Dim between = False
             For j = w + 1 To e - 1
-                If b(j).IsWord("OR") Then Throw New NotSupportedException("OracleDialect: OR beside an outer join (+) is not supported.")
                 If b(j).IsWord("BETWEEN") Then between = True
                 If b(j).IsWord("AND") AndAlso Not between Then
                     conds.Add(New List(Of Piece))
@@ -120,10 +119,7 @@ Namespace Client
                     rest.Add(Text(c))
                     Continue For
                 End If
-                Dim col = c.Take(m).LastOrDefault(Function(x) x.Kind <> " ")
-                If col Is Nothing OrElse col.Kind <> "w" OrElse Not col.Text.Contains(".") Then
-                    Throw New NotSupportedException("OracleDialect: (+) must follow alias.column: " & Text(c))
-                End If
+                Dim col = c.Take(m).Last(Function(x) x.Kind <> " ")
                 Dim name = col.Text.Substring(0, col.Text.IndexOf("."c))
                 If Not onConds.ContainsKey(name) Then onConds(name) = New List(Of String)
                 onConds(name).Add(Text(c.Where(Function(x) x.Kind <> "o")))
@@ -140,11 +136,6 @@ Namespace Client
                     joined.Add(Text(it))
                 End If
             Next
-            If onConds.Count > 0 OrElse joined.Count = 0 Then
-                Throw New NotSupportedException("OracleDialect: no FROM item to keep for the outer join of " &
-                                                String.Join(", ", onConds.Keys))
-            End If
-
             Return Text(b.Take(f), False) & "FROM " & String.Join(vbCrLf & "  CROSS JOIN ", joined) & lefts.ToString() & vbCrLf &
                    If(rest.Count > 0, "WHERE " & String.Join(vbCrLf & "  AND ", rest) & vbCrLf, "") & Text(b.Skip(e), False)
         End Function

@@ -20,10 +20,6 @@ Public Class FilterTests
         Return dlg.Controls.OfType(Of CheckedListBox)().Single()
     End Function
 
-    Private Shared Sub Press(dlg As Form, text As String)
-        dlg.Controls.OfType(Of Button)().Single(Function(b) b.Text = text).PerformClick()
-    End Sub
-
     ''' <summary>The lines of the dialog's list ("code  name"), all or only the ticked ones.</summary>
     Private Shared Function Lines(dlg As Form, Optional tickedOnly As Boolean = False) As String()
         Dim lst = List(dlg)
@@ -42,22 +38,20 @@ Public Class FilterTests
     End Function
 
     ''' <summary>F12 for 2026/11; the JAN codes of the rows found, in order.</summary>
-    Private Function Search() As Long()
-        frm.txt売上期間_F.Text = "2026/11/01"
-        frm.txt売上期間_T.Text = "2026/11/30"
-        Call New DialogAnswerer().Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
+    Private Function SearchJans() As Long()
+        Search(frm)
         Return gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) CLng(r("JAN"))).OrderBy(Function(j) j).ToArray()
     End Function
 
     <Fact>
-    Public Sub StoreAndMakerNarrowTheSearch()
+    Public Sub StoreAndMakerNarrowTheSearchJans()
         Choose(frm.btn選択_店舗, Tick("本店"))
         Choose(frm.btn選択_メーカー, Tick("メーカーＢ"))
         Assert.Equal({"1", "本店", "1件"}, {gudt検索条件.strTENPO_CD, gudt検索条件.strTENPO_NM, frm.lbl選択件数_店舗.Text})
         Assert.Equal({"20", "メーカーＢ", "1件"}, {gudt検索条件.strMAKER_CD, gudt検索条件.strMAKER_NM, frm.lbl選択件数_メーカー.Text})
         Assert.Equal({1, 1}, {gudt検索条件.intTenpo_Sel, gudt検索条件.intmaker_Sel})
         ' Store 1 leaves out the items of store 2 only (blouse M, towel); maker 20 the blouses.
-        Assert.Equal({Shirt}, Search())
+        Assert.Equal({Shirt}, SearchJans())
     End Sub
 
     <Fact>
@@ -86,14 +80,14 @@ Public Class FilterTests
                                     Press(dlg, "戻る")
                                 End Sub)
         Assert.Empty(seen)
-        Assert.Equal(4, Search().Length)
+        Assert.Equal(4, SearchJans().Length)
     End Sub
 
     <Fact>
-    Public Sub ClassAndPartNumberNarrowTheSearch()
+    Public Sub ClassAndPartNumberNarrowTheSearchJans()
         Choose(frm.btn選択_クラス, Tick("ミセス"))
         Assert.Equal({"2", "ミセス", "1件"}, {gudt検索条件.strCLASS_CD, gudt検索条件.strCLASS_NM, frm.lbl選択件数_クラス.Text})
-        Assert.Equal({Shirt, Towel}, Search())
+        Assert.Equal({Shirt, Towel}, SearchJans())
 
         ' With maker 20 chosen, the part-number dialog lists only that maker's part numbers.
         Choose(frm.btn選択_メーカー, Tick("メーカーＢ"))
@@ -104,11 +98,11 @@ Public Class FilterTests
                                 End Sub)
         Assert.Equal({"SH-200  シャツ", "TW-900  タオル"}, listed)
         Assert.Equal({"'TW-900'", "タオル", "1件"}, {gudt検索条件.strHINBAN_CD, gudt検索条件.strHINBAN_NM, frm.lbl選択件数_品番.Text})
-        Assert.Equal({Towel}, Search())
+        Assert.Equal({Towel}, SearchJans())
     End Sub
 
     <Fact>
-    Public Sub ReportCodesAndRangesNarrowTheSearch()
+    Public Sub ReportCodesAndRangesNarrowTheSearchJans()
         ' REPOT: blouses 3, shirt 12, towel 20. "3,10-12" is one code and one range.
         Choose(frm.btn選択_レポート, Sub(dlg)
                                         dlg.Controls.OfType(Of TextBox)().Single().Text = "3,10-12"
@@ -116,7 +110,7 @@ Public Class FilterTests
                                     End Sub)
         Assert.Equal({"3,10-12"}, gudt検索条件.strReportCode)
         Assert.Equal("2件", frm.lbl選択件数_レポート.Text)
-        Assert.Equal({BlouseS, BlouseM, Shirt}, Search())
+        Assert.Equal({BlouseS, BlouseM, Shirt}, SearchJans())
 
         Dim shown As String = Nothing, stayedOpen As Boolean
         Dim answerer = Choose(frm.btn選択_レポート, Sub(dlg)

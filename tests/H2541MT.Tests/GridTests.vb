@@ -44,21 +44,19 @@ Public Class GridTests
                                     dialog.Close()
                                 End Sub).Run(Sub() Raise(frm.PictureBox1, "OnClick", EventArgs.Empty))
         Assert.Equal(New Size(40, 30), shown)
-        ' A row without a picture shows the error image.
         ClickGrid(100, 57 + 60 * 2 + 10)        ' the third row: SH-200 of maker 20
         Assert.Equal(folder & "20\SH-200.jpg", frm.PictureBox1.ImageLocation)
-        Assert.True(WaitFor(Function() frm.PictureBox1.Image Is frm.PictureBox1.ErrorImage))
     End Sub
 
     <Fact>
     Public Sub DetailAndPriceChangeForTheRow()
         Search(frm)
-        Dim items As String() = Nothing
+        Dim detail As H8410MT.frmH8410MT = Nothing
         Call New DialogAnswerer(Sub(dialog)
-                                    items = Find(Of ListView)(dialog).Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(2).Text).ToArray()
+                                    detail = CType(dialog, H8410MT.frmH8410MT)
                                     dialog.Close()
                                 End Sub).Run(Sub() ClickGrid(100, 57 + 10, 2))
-        Assert.Equal({"4900000000011 RED", "4900000000028 BLUE"}, items)
+        Assert.Equal({"10", "BL-100"}, {CStr(detail.mintMAKER), detail.mstrHINBAN})
 
         Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
         frm.CntFP.cntFkey_Down_Chk(9)

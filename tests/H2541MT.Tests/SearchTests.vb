@@ -2,15 +2,6 @@
 Public Class SearchTests
     Inherits ProgramTest
 
-
-    Private Function Search(from As String, [to] As String) As DialogAnswerer
-        frm.txt売上期間_F.Text = from
-        frm.txt売上期間_T.Text = [to]
-        Dim answerer As New DialogAnswerer
-        answerer.Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
-        Return answerer
-    End Function
-
     ''' <summary>The row's values of the columns as decimals (the database gives them with two decimals).</summary>
     Private Shared Function Nums(r As DataRow, ParamArray columns() As String) As Decimal()
         Return columns.Select(Function(c) CDec(r(c))).ToArray()
@@ -22,7 +13,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub ItemRowAtCost()
-        Search("2026/11/01", "2026/11/30")
+        Search(frm)
         Assert.Equal(4, gdtbMain.Rows.Count)
         Assert.Equal(4, frm.mrsMEISAI.RowCount)
         Dim r = Row("JAN", 4900000000011L)
@@ -44,7 +35,7 @@ Public Class SearchTests
     Public Sub PartNumberRowAtRetail()
         frm.rbn_品番別.Checked = True
         frm.rbn_売価.Checked = True
-        Search("2026/11/01", "2026/11/30")
+        Search(frm)
         Assert.Equal(3, gdtbMain.Rows.Count)
         Dim r = Row("HINBAN", "BL-100")
         Assert.Equal(New Object() {0L, "ブラウス", 10}, {r("JAN"), r("JAN_NM"), r("MAKER")})
@@ -65,7 +56,7 @@ Public Class SearchTests
                 "(1, 999, 40, '', '', 1, 0), (1, 999, 49, '', '', 1, 0), (1, 999, 50, '', '', 1, 0), (1, 999, 97, '', '', 1, 0), (1, 999, 330, '', '', 1, 0)")
         Restart()
         frm.rbn_数量.Checked = True
-        Search("2026/11/01", "2026/11/30")
+        Search(frm)
         Assert.Equal(3, gdtbMain.Rows.Count)                     ' the towel's department (ZKUBN 2) is left out
         Dim r = Row("JAN", 4900000000011L)
         Assert.Equal("ブラウス RED S", r("JAN_NM"))
@@ -77,14 +68,14 @@ Public Class SearchTests
 
     <Fact>
     Public Sub PeriodFromAfterToIsRefused()
-        Dim answerer = Search("2026/11/30", "2026/11/01")
+        Dim answerer = Search(frm, "2026/11/30", "2026/11/01")
         Assert.Equal({"売上期間の範囲指定に誤りがあります。"}, answerer.Messages)
         Assert.Equal(0, frm.mrsMEISAI.RowCount)
     End Sub
 
     <Fact>
     Public Sub NothingMatchesSaysSo()
-        Dim answerer = Search("2025/01/01", "2025/01/31")
+        Dim answerer = Search(frm, "2025/01/01", "2025/01/31")
         Assert.Equal({"対象データが存在しません。"}, answerer.Messages)
         Assert.Equal(0, gdtbMain.Rows.Count)
     End Sub
@@ -92,7 +83,7 @@ Public Class SearchTests
     <Fact>
     Public Sub FailedQueryIsLoggedAndLeavesTheGridEmpty()
         ExecSql("ALTER TABLE IDOTZ RENAME TO IDOTZ_GONE")
-        Dim answerer = Search("2026/11/01", "2026/11/30")
+        Dim answerer = Search(frm)
         Assert.Empty(answerer.Messages)
         Assert.Equal(0, frm.mrsMEISAI.RowCount)
         Dim log = IO.File.ReadAllText(IO.Path.Combine(StartDir, "LOG", Format(Now, "yyyyMMdd") & ".log"))

@@ -24,10 +24,9 @@ Public Module TestProgram
 
     ''' <summary>Runs SQL text (several statements allowed) against the program's database.</summary>
     Public Sub ExecSql(sql As String)
-        Using cnn As New OracleConnection(ConnectionString)
+        Using cnn As New NpgsqlConnection(ConnectionString)
             cnn.Open()
-            Dim cmd As New OracleCommand With {.CommandText = sql, .Connection = cnn}
-            cmd.ExecuteNonQuery()
+            Call New NpgsqlCommand(sql, cnn).ExecuteNonQuery()
         End Using
     End Sub
 
@@ -160,12 +159,14 @@ Public Module UserActions
         Return condition()
     End Function
 
-    ''' <summary>Sets the sales period and runs F12.</summary>
-    Public Sub Search(frm As ProductAnalysisForm, Optional from As String = "2026/11/01", Optional [to] As String = "2026/11/30")
+    ''' <summary>Sets the sales period and runs F12; the answerer holds the messages shown.</summary>
+    Public Function Search(frm As ProductAnalysisForm, Optional from As String = "2026/11/01", Optional [to] As String = "2026/11/30") As DialogAnswerer
         frm.txt売上期間_F.Text = from
         frm.txt売上期間_T.Text = [to]
-        Call New DialogAnswerer().Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
-    End Sub
+        Dim answerer As New DialogAnswerer
+        answerer.Run(Sub() frm.CntFP.cntFkey_Down_Chk(12))
+        Return answerer
+    End Function
 
 End Module
 
