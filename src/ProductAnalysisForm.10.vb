@@ -340,11 +340,11 @@ Partial Public Class ProductAnalysisForm
                 ' The group range is set only when item 5 is on. With mintToTxtFlag 0, the end
                 ' equals the start, so only one group is passed.
                 If gudt項目Data(5).mintFlag = 1 Then    '分類選択
-                    .mintGroup_S = CInt(gudt項目Data(6).mlngInitFrom)
+                    .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)
                     If gudt項目Data(5).mintToTxtFlag = 0 Then
-                        .mintGroup_E = CInt(gudt項目Data(6).mlngInitFrom)
+                        .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)
                     Else
-                        .mintGroup_E = CInt(gudt項目Data(6).mlngInitTo)
+                        .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)
                     End If
                 End If
                 .mintBumon_S = CInt(gudt項目Data(6).mlngInitFrom)

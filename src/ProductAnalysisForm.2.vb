@@ -291,13 +291,13 @@ Partial Public Class ProductAnalysisForm
             ' The group range is set only when item 5 has flag 1; otherwise the selection form
             ' keeps whatever range it already held.
             If gudt項目Data(5).mintFlag = 1 Then
-                .mintGroup_S = CInt(gudt項目Data(8).mlngInitFrom)                               '   選択可能開始コード
+                .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)                               '   選択可能開始コード
                 ' With a to-flag of 0, only a single code is allowed, so the end of the range is
                 ' set to the start. For example, From 120 gives 120 to 120.
                 If gudt項目Data(5).mintToTxtFlag = 0 Then
-                    .mintGroup_E = CInt(gudt項目Data(8).mlngInitFrom)                           '   選択可能開始コード
+                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)                           '   選択可能開始コード
                 Else
-                    .mintGroup_E = CInt(gudt項目Data(8).mlngInitTo)                             '   選択可能終了コード
+                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)                             '   選択可能終了コード
                 End If
 
             End If
@@ -361,11 +361,11 @@ Partial Public Class ProductAnalysisForm
             .mstr名称 = Replace(Replace(gudt項目Data(7).mstrName, "*", ""), ":", "")            '   仕入先選択名定義（画面上部）
             .mintSiire_Max = gudt検索条件.intSiire_Max                                          '   仕入先数初期値
             If gudt項目Data(5).mintFlag = 1 Then
-                .mintGroup_S = CInt(gudt項目Data(7).mlngInitFrom)                               '   選択可能開始コード
+                .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)                               '   選択可能開始コード
                 If gudt項目Data(5).mintToTxtFlag = 0 Then
-                    .mintGroup_E = CInt(gudt項目Data(7).mlngInitFrom)                           '   選択可能開始コード
+                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)                           '   選択可能開始コード
                 Else
-                    .mintGroup_E = CInt(gudt項目Data(7).mlngInitTo)                             '   選択可能終了コード
+                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)                             '   選択可能終了コード
                 End If
 
             End If

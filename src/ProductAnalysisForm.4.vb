@@ -378,6 +378,7 @@ Partial Public Class ProductAnalysisForm
                     ' gets no argument here. 1 is preview, 2 is print and 3 is PDF.
                     gintPrintType = 2
                     fprn.ShowDialog()
+                    fprn.Dispose()
 
                     fprn = Nothing
                     Me.Cursor = Cursors.Default
@@ -413,6 +414,7 @@ Partial Public Class ProductAnalysisForm
 
                         gintPrintType = 3
                         fprn.ShowDialog()
+                        fprn.Dispose()
 
                         fprn = Nothing
                     End If
@@ -458,6 +460,7 @@ Partial Public Class ProductAnalysisForm
 
                     gintPrintType = 1
                     fprn.ShowDialog()
+                    fprn.Dispose()
 
                     fprn = Nothing
                     Me.Cursor = Cursors.Default
@@ -560,6 +563,11 @@ Partial Public Class ProductAnalysisForm
 
             Dim d_ As Action(Of Boolean) = AddressOf SetFormEnabled
 
+            ' Exited is raised on a thread-pool thread, so Invoke moves the re-enable onto the UI
+            ' thread, after this method has disabled the form. The handler is attached before Start
+            ' so that a quick exit is not missed; Exited fires only because EnableRaisingEvents is set.
+            AddHandler p.Exited, Sub(sender As Object, e As EventArgs) Me.Invoke(d_, True)
+
             Dim rtn As Boolean
             Try
                 ' If Start throws, rtn keeps its default False and the next line exits. Start also
@@ -573,10 +581,6 @@ Partial Public Class ProductAnalysisForm
             ' The form is disabled only after Start has returned True. A failed or throwing start
             ' leaves it usable.
             d_.Invoke(False)
-
-            ' Exited is raised on a thread-pool thread, so Invoke moves the re-enable onto the UI
-            ' thread. Exited fires only because EnableRaisingEvents was set before Start.
-            AddHandler p.Exited, Sub(sender As Object, e As EventArgs) Me.Invoke(d_, True)
 
         End If
 

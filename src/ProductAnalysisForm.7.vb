@@ -336,7 +336,8 @@ Partial Public Class ProductAnalysisForm
         ' The full statement is logged before execution.
         gobjCommDB.psbログ出力("SQL, " & strSQL_ALL)
 
-        ' Only query execution is guarded; a failure while reading rows is not caught here.
+        ' Only query execution is guarded; a failure while reading rows is not caught here, but
+        ' the reader is closed either way.
         Try
             'SQL文の設定
             With objCmd
@@ -356,6 +357,7 @@ Partial Public Class ProductAnalysisForm
 
         intListCNT = 0
 
+        Try
         Do Until objDataReader.Read = False
 
             intListCNT = intListCNT + 1
@@ -685,11 +687,13 @@ Partial Public Class ProductAnalysisForm
             gdtbMain.Rows.Add(dtrTempData)
 
         Loop
+        Finally
         If Not objDataReader Is Nothing Then
 
             objDataReader.Close()
 
         End If
+        End Try
 
         Exit Function
 

@@ -129,4 +129,21 @@ Public Class FilterTests
         Assert.Equal("2件", frm.lbl選択件数_レポート.Text)
     End Sub
 
+    <Fact>
+    Public Sub CategoryItemGivesTheGroupRangeOfTheDialogs()
+        ' Item 5 (分類) switched on with the range 10-20 in the screen definition.
+        Dim sjis = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim definition = Path.Combine(StartDir, "INI", "H2541MT_商品分析管理表.xml")
+        File.WriteAllText(definition, File.ReadAllText(definition, sjis).Replace(
+            "分類*:         ,0000,005,0220,0204,0004,0001,0006,00000,0000,分類                  ,000000001,0000000000000,0000000009999",
+            "分類*:         ,0001,005,0220,0204,0004,0001,0006,00000,0000,分類                  ,000000001,0000000000010,0000000000020"), sjis)
+        Restart()
+        For Each btn In {frm.btn選択_部門, frm.btn選択_仕入先, frm.btn選択_メーカー}
+            Choose(btn, Sub(dlg) Press(dlg, "戻る"))
+        Next
+        Assert.Equal({10, 20, 10, 20, 10, 20}, {gFrm部門選択.mintGroup_S, gFrm部門選択.mintGroup_E,
+                                                 gFrm仕入選択.mintGroup_S, gFrm仕入選択.mintGroup_E,
+                                                 gFrmメーカー選択.mintGroup_S, gFrmメーカー選択.mintGroup_E})
+    End Sub
+
 End Class
