@@ -9,32 +9,32 @@ Partial Public Class Template1
     Friend WithEvents HINBAN As GrapeCity.Win.MultiRow.LabelCell
     Friend WithEvents URIAGE_KOSU As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents SIIRE_KOSU As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _transferQuantityCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents IDO_KOSU As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents LabelCell1 As GrapeCity.Win.MultiRow.LabelCell
-    Friend WithEvents _stockQuantityCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents ZAIKO_KOSU As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents KOSEI_URIAGE As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents KIKAN_SIIRE As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents NumericUpDownCell1 As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents ARARIEKI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents RIEKI_KOKENDO As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _janCodeCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents JAN As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents URIAGE_DKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents SIIRE_DKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _transferDailyTotalCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents IDO_DKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents URIAGE_NEBIKI As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _stockDailyTotalCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents ZAIKO_DKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents KOSEI_SIIRE As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents KIKAN_GENKA As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents RITSU_NEIRE As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents RITSU_RIEKI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents ZAIKO_KAITENRITSU As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _janNameCell As GrapeCity.Win.MultiRow.LabelCell
+    Friend WithEvents JAN_NM As GrapeCity.Win.MultiRow.LabelCell
     Friend WithEvents URIAGE_UKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents SIIRE_UKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _transferUnitTotalCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents IDO_UKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents BAIHEN_SAGAKU As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _stockUnitTotalCell As GrapeCity.Win.MultiRow.NumericUpDownCell
-    Friend WithEvents _baseStockCell As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents ZAIKO_UKEI As GrapeCity.Win.MultiRow.NumericUpDownCell
+    Friend WithEvents KISYU_ZAIKO As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents KIKAN_BAIKA As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents RITSU_HUDAIRE As GrapeCity.Win.MultiRow.NumericUpDownCell
     Friend WithEvents ZAIKO_NISSU As GrapeCity.Win.MultiRow.NumericUpDownCell
