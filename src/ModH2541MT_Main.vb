@@ -420,23 +420,23 @@ Module ModH2541MT_Main
     ''' <summary>
     ''' Slots 0 to 4. C_ヘッダー1 to C_ヘッダー4 index slots 1 to 4.
     ''' </summary>
-    Public gudt帳票ヘッダー項目Data(4) As 帳票ヘッダー項目
+    Public gudt帳票ヘッダー項目Data(C_ヘッダー4) As 帳票ヘッダー項目
 
     ''' <summary>
     ''' Slots 0 to 2, which fit C_チェック1 and C_チェック2.
     ''' </summary>
-    Public gudtチェックボックス項目Data(2) As Frmプリント範囲.mFrmプリント範囲.チェックボックス項目
+    Public gudtチェックボックス項目Data(C_チェック2) As Frmプリント範囲.mFrmプリント範囲.チェックボックス項目
 
     ''' <summary>
     ''' Slots 0 to 3, which fit C_ラジオ1 to C_ラジオ3.
     ''' </summary>
-    Public gudtラジオボックス項目Data(3) As Frmプリント範囲.mFrmプリント範囲.チェックボックス項目
+    Public gudtラジオボックス項目Data(C_ラジオ3) As Frmプリント範囲.mFrmプリント範囲.チェックボックス項目
 
     ''' <summary>
     ''' An upper bound of 28 gives slots 0 to 28, so the item codes C_店舗 (1) to C_テンダー (28) index
     ''' the array directly. An item code above 28 needs this bound raised.
     ''' </summary>
-    Public gudt項目Data(28) As Frmプリント範囲.mFrmプリント範囲.項目
+    Public gudt項目Data(C_テンダー) As Frmプリント範囲.mFrmプリント範囲.項目
 
     Public gobj画面 As cls画面.mcls画面 = New cls画面.mcls画面
 

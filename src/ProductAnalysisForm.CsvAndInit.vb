@@ -161,16 +161,16 @@ Partial Public Class ProductAnalysisForm
     Private Function fncCSV_Write_Title() As Boolean
         Dim strData As String = ""
 
-        For Con = 1 To 3
+        For Con = C_ヘッダー1 To C_ヘッダー3
             With gudt帳票ヘッダー項目Data(Con)
                 ' Line breaks go only between the three heading rows, so the block has no trailing
                 ' break, like each product block.
-                If Con <> 1 Then
+                If Con <> C_ヘッダー1 Then
                     strData = strData + vbNewLine
                 End If
 
                 Select Case Con
-                    Case 1
+                    Case C_ヘッダー1
                         ' Heading names are trimmed but not quoted, so a comma in a name adds a
                         ' column.
                         strData = strData & .mstrHeaderNm1.Trim
@@ -184,7 +184,7 @@ Partial Public Class ProductAnalysisForm
                         strData = strData & "," & .mstrHeaderNm9.Trim
                         strData = strData & "," & .mstrHeaderNm10.Trim
                         strData = strData & "," & .mstrHeaderNm11.Trim
-                    Case 2
+                    Case C_ヘッダー2
                         strData = strData & .mstrHeaderNm1.Trim
                         strData = strData & "," & .mstrHeaderNm2.Trim
                         strData = strData & "," & .mstrHeaderNm3.Trim
@@ -196,7 +196,7 @@ Partial Public Class ProductAnalysisForm
                         strData = strData & "," & .mstrHeaderNm9.Trim
                         strData = strData & "," & .mstrHeaderNm10.Trim
                         strData = strData & "," & .mstrHeaderNm11.Trim
-                    Case 3
+                    Case C_ヘッダー3
                         strData = strData & .mstrHeaderNm1.Trim
                         strData = strData & "," & .mstrHeaderNm2.Trim
                         strData = strData & "," & .mstrHeaderNm3.Trim
@@ -614,7 +614,7 @@ Partial Public Class ProductAnalysisForm
             .mcntFPcolFColor(17) = Color.Black
 
             ' blnFkeyUse must allow index 24. Index 0, the print bar flag, is not copied.
-            For intLpc = 1 To 24
+            For intLpc = 1 To C_MAX_Fkey
                 blnFkeyUse(intLpc) = .mcntFPintF_FUNC(intLpc)
             Next
 
@@ -650,53 +650,53 @@ Partial Public Class ProductAnalysisForm
         With Me
 
             '出力区分
-            .lbl出力基準.Text = gudtラジオボックス項目Data(1).mstrGbxNm.Trim
-            ' The radio texts and initial states come from gudtラジオボックス項目Data(1); group 2 below
+            .lbl出力基準.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm.Trim
+            ' The radio texts and initial states come from gudtラジオボックス項目Data(C_ラジオ1); group 2 below
             ' drives the turnover basis that changes the CSV heading.
-            .rbn_商品コード別.Text = gudtラジオボックス項目Data(1).mstrchkNm1.Trim
-            .rbn_品番別.Text = gudtラジオボックス項目Data(1).mstrchkNm2.Trim
-            .rbn_商品コード別.Checked = gudtラジオボックス項目Data(1).mblnchkNm1_Chk
-            .rbn_品番別.Checked = gudtラジオボックス項目Data(1).mblnchkNm2_Chk
+            .rbn_商品コード別.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm1.Trim
+            .rbn_品番別.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm2.Trim
+            .rbn_商品コード別.Checked = gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk
+            .rbn_品番別.Checked = gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm2_Chk
 
             '集計区分
-            .lbl売上期間.Text = (gudt項目Data(20).mstrName).Trim      '日付
-            .lbl店舗.Text = (gudt項目Data(1).mstrName).Trim           '店舗ｺｰﾄﾞ
-            .lblTantoCD.Text = (gudt項目Data(11).mstrName).Trim       '担当者コード
-            .lblメーカー.Text = (gudt項目Data(8).mstrName).Trim      'メーカーコード
-            .lbl仕入先.Text = (gudt項目Data(7).mstrName).Trim        '仕入先ｺｰﾄﾞ
-            .lblクラス.Text = (gudt項目Data(12).mstrName).Trim       '顧客層
-            .lblレポート.Text = (gudt項目Data(14).mstrName).Trim      '陳列場所
-            .lblシーズン.Text = (gudt項目Data(19).mstrName).Trim     '季節ｺｰﾄﾞ
-            .lbl部門.Text = (gudt項目Data(6).mstrName).Trim          '部門ｺｰﾄﾞ
-            .lbl品番.Text = (gudt項目Data(16).mstrName).Trim        '品番ｺｰﾄﾞ
+            .lbl売上期間.Text = (gudt項目Data(C_年月日).mstrName).Trim      '日付
+            .lbl店舗.Text = (gudt項目Data(C_店舗).mstrName).Trim           '店舗ｺｰﾄﾞ
+            .lblTantoCD.Text = (gudt項目Data(C_担当者).mstrName).Trim       '担当者コード
+            .lblメーカー.Text = (gudt項目Data(C_メーカー).mstrName).Trim      'メーカーコード
+            .lbl仕入先.Text = (gudt項目Data(C_仕入先).mstrName).Trim        '仕入先ｺｰﾄﾞ
+            .lblクラス.Text = (gudt項目Data(C_クラス).mstrName).Trim       '顧客層
+            .lblレポート.Text = (gudt項目Data(C_レポート).mstrName).Trim      '陳列場所
+            .lblシーズン.Text = (gudt項目Data(C_季節).mstrName).Trim     '季節ｺｰﾄﾞ
+            .lbl部門.Text = (gudt項目Data(C_部門).mstrName).Trim          '部門ｺｰﾄﾞ
+            .lbl品番.Text = (gudt項目Data(C_品番).mstrName).Trim        '品番ｺｰﾄﾞ
 
             '在庫回転率
-            .lbl在庫回転率.Text = gudtラジオボックス項目Data(2).mstrGbxNm.Trim
-            .rbn_原価.Text = gudtラジオボックス項目Data(2).mstrchkNm1.Trim
-            .rbn_売価.Text = gudtラジオボックス項目Data(2).mstrchkNm2.Trim
-            .rbn_数量.Text = gudtラジオボックス項目Data(2).mstrchkNm3.Trim
-            .rbn_原価.Checked = gudtラジオボックス項目Data(2).mblnchkNm1_Chk
-            .rbn_売価.Checked = gudtラジオボックス項目Data(2).mblnchkNm2_Chk
-            .rbn_数量.Checked = gudtラジオボックス項目Data(2).mblnchkNm3_Chk
+            .lbl在庫回転率.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm.Trim
+            .rbn_原価.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm1.Trim
+            .rbn_売価.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm2.Trim
+            .rbn_数量.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm3.Trim
+            .rbn_原価.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk
+            .rbn_売価.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk
+            .rbn_数量.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk
         End With
 
         With Me
 
             '開始
-            .txt売上期間_F.Tag = 20
+            .txt売上期間_F.Tag = C_年月日
 
             '終了
-            .txt売上期間_T.Tag = 20
+            .txt売上期間_T.Tag = C_年月日
 
-            .txtTanto.Tag = 11
-            .btn選択_店舗.Tag = 1
-            .btn選択_メーカー.Tag = 8
-            .btn選択_仕入先.Tag = 7
-            .btn選択_クラス.Tag = 12
-            .btn選択_レポート.Tag = 14
-            .btn選択_シーズン.Tag = 19
-            .btn選択_部門.Tag = 6
-            .btn選択_品番.Tag = 16
+            .txtTanto.Tag = C_担当者
+            .btn選択_店舗.Tag = C_店舗
+            .btn選択_メーカー.Tag = C_メーカー
+            .btn選択_仕入先.Tag = C_仕入先
+            .btn選択_クラス.Tag = C_クラス
+            .btn選択_レポート.Tag = C_レポート
+            .btn選択_シーズン.Tag = C_季節
+            .btn選択_部門.Tag = C_部門
+            .btn選択_品番.Tag = C_品番
 
         End With
 

@@ -255,7 +255,7 @@ Partial Public Class ProductAnalysisForm
 
             ' Item 16 keeps its From and To values as text, with To trimmed. Every other item must
             ' hold numbers in both columns, or CLng throws.
-            If intI = 16 Then
+            If intI = C_品番 Then
                 .mstrInitFrom = strData(13)
                 .mstrInitTo = strData(14).Trim
             Else
@@ -279,32 +279,32 @@ Partial Public Class ProductAnalysisForm
         Dim strCD As String                         '   出力条件（コード）
         Dim strNM As String                         '   出力条件（名称）
         '編集不可でF3が押されたときは、処理しない
-        If gudt項目Data(8).mintFlag <> 10 And gudt項目Data(8).mintFlag <> 11 Then Exit Sub
+        If gudt項目Data(C_メーカー).mintFlag <> 10 And gudt項目Data(C_メーカー).mintFlag <> 11 Then Exit Sub
 
         With gFrmメーカー選択
             .gobjcommDB = gobjCommDB                                                            '   汎用ＤＢクラス
-            .mintメーカー選択 = gudt項目Data(8).mintFlag                                        '   メーカー選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
+            .mintメーカー選択 = gudt項目Data(C_メーカー).mintFlag                                        '   メーカー選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
             ' Asterisks and colons are removed from the item name before it is shown as the dialog
             ' title.
-            .mstr名称 = Replace(Replace(gudt項目Data(8).mstrName, "*", ""), ":", "")            '   メーカー選択名定義（画面上部）
+            .mstr名称 = Replace(Replace(gudt項目Data(C_メーカー).mstrName, "*", ""), ":", "")            '   メーカー選択名定義（画面上部）
             .mintmaker_Max = gudt検索条件.intmaker_Max                                          '   メーカー数初期値
             ' The group range is set only when item 5 has flag 1; otherwise the selection form
             ' keeps whatever range it already held.
-            If gudt項目Data(5).mintFlag = 1 Then
-                .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)                               '   選択可能開始コード
+            If gudt項目Data(C_分類).mintFlag = 1 Then
+                .mintGroup_S = CInt(gudt項目Data(C_分類).mlngInitFrom)                               '   選択可能開始コード
                 ' With a to-flag of 0, only a single code is allowed, so the end of the range is
                 ' set to the start. For example, From 120 gives 120 to 120.
-                If gudt項目Data(5).mintToTxtFlag = 0 Then
-                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)                           '   選択可能開始コード
+                If gudt項目Data(C_分類).mintToTxtFlag = 0 Then
+                    .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitFrom)                           '   選択可能開始コード
                 Else
-                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)                             '   選択可能終了コード
+                    .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitTo)                             '   選択可能終了コード
                 End If
 
             End If
 
             ' CInt throws OverflowException when the stored Long is outside the Integer range.
-            .mintmaker_S = CInt(gudt項目Data(8).mlngInitFrom)                                   '   選択可能開始コード
-            .mintmaker_E = CInt(gudt項目Data(8).mlngInitTo)                                     '   選択可能終了コード
+            .mintmaker_S = CInt(gudt項目Data(C_メーカー).mlngInitFrom)                                   '   選択可能開始コード
+            .mintmaker_E = CInt(gudt項目Data(C_メーカー).mlngInitTo)                                     '   選択可能終了コード
             .gobjcommDB.mbln起動終了No_Log = True                                               '   LOG出力
             ' ShowDialog throws when the form is already visible, so the form is hidden first.
             .Visible = False
@@ -353,26 +353,26 @@ Partial Public Class ProductAnalysisForm
         Dim strCD As String                         '   出力条件（コード）
         Dim strNM As String                         '   出力条件（名称）
         '編集不可でF3が押されたときは、処理しない
-        If gudt項目Data(7).mintFlag <> 10 And gudt項目Data(7).mintFlag <> 11 Then Exit Sub
+        If gudt項目Data(C_仕入先).mintFlag <> 10 And gudt項目Data(C_仕入先).mintFlag <> 11 Then Exit Sub
 
         With gFrm仕入選択
             .gobjcommDB = gobjCommDB                                                            '   汎用ＤＢクラス
-            .mint仕入先選択 = gudt項目Data(7).mintFlag                                          '   仕入先選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
-            .mstr名称 = Replace(Replace(gudt項目Data(7).mstrName, "*", ""), ":", "")            '   仕入先選択名定義（画面上部）
+            .mint仕入先選択 = gudt項目Data(C_仕入先).mintFlag                                          '   仕入先選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
+            .mstr名称 = Replace(Replace(gudt項目Data(C_仕入先).mstrName, "*", ""), ":", "")            '   仕入先選択名定義（画面上部）
             .mintSiire_Max = gudt検索条件.intSiire_Max                                          '   仕入先数初期値
-            If gudt項目Data(5).mintFlag = 1 Then
-                .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)                               '   選択可能開始コード
-                If gudt項目Data(5).mintToTxtFlag = 0 Then
-                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)                           '   選択可能開始コード
+            If gudt項目Data(C_分類).mintFlag = 1 Then
+                .mintGroup_S = CInt(gudt項目Data(C_分類).mlngInitFrom)                               '   選択可能開始コード
+                If gudt項目Data(C_分類).mintToTxtFlag = 0 Then
+                    .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitFrom)                           '   選択可能開始コード
                 Else
-                    .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)                             '   選択可能終了コード
+                    .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitTo)                             '   選択可能終了コード
                 End If
 
             End If
 
             ' Same steps as the maker selection, using item 7 and the supplier fields.
-            .mintSiire_S = CInt(gudt項目Data(7).mlngInitFrom)                                   '   選択可能開始コード
-            .mintSiire_E = CInt(gudt項目Data(7).mlngInitTo)                                     '   選択可能終了コード
+            .mintSiire_S = CInt(gudt項目Data(C_仕入先).mlngInitFrom)                                   '   選択可能開始コード
+            .mintSiire_E = CInt(gudt項目Data(C_仕入先).mlngInitTo)                                     '   選択可能終了コード
             .gobjcommDB.mbln起動終了No_Log = True                                               '   LOG出力
             .ShowDialog()                                                                         '   仕入先選択画面を表示する
             If .mblnOutFlag = True Then                                                         '   仕入先選択画面にて「確定」が押された時
@@ -410,16 +410,16 @@ Partial Public Class ProductAnalysisForm
         Dim strCD As String                         '   出力条件（コード）
         Dim strNM As String                         '   出力条件（名称）
         '編集不可でF3が押されたときは、処理しない
-        If gudt項目Data(19).mintFlag <> 10 And gudt項目Data(19).mintFlag <> 11 Then Exit Sub
+        If gudt項目Data(C_季節).mintFlag <> 10 And gudt項目Data(C_季節).mintFlag <> 11 Then Exit Sub
 
         With gFrm季節選択
             .gobjcommDB = gobjCommDB                                                            '   汎用ＤＢクラス
-            .mint季節選択 = gudt項目Data(19).mintFlag                                           '   季節選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
-            .mstr名称 = Replace(Replace(gudt項目Data(19).mstrName, "*", ""), ":", "")           '   季節選択名定義（画面上部）
+            .mint季節選択 = gudt項目Data(C_季節).mintFlag                                           '   季節選択( 1:単 2:複 3:全 10:名称選択無 11:範囲選択無 12:全選択無 )
+            .mstr名称 = Replace(Replace(gudt項目Data(C_季節).mstrName, "*", ""), ":", "")           '   季節選択名定義（画面上部）
             .mintKisetu_Max = gudt検索条件.intKisetu_Max                                        '   季節数初期値
             ' Seasons have no group range; only item 19's From and To limit the selectable codes.
-            .mintKisetu_S = CInt(gudt項目Data(19).mlngInitFrom)                                 '   選択可能開始コード
-            .mintKisetu_E = CInt(gudt項目Data(19).mlngInitTo)                                   '   選択可能終了コード
+            .mintKisetu_S = CInt(gudt項目Data(C_季節).mlngInitFrom)                                 '   選択可能開始コード
+            .mintKisetu_E = CInt(gudt項目Data(C_季節).mlngInitTo)                                   '   選択可能終了コード
             .gobjcommDB.mbln起動終了No_Log = True                                               '   LOG出力
             .ShowDialog()                                                                         '   季節選択画面を表示する
             If .mblnOutFlag = True Then                                                         '   季節選択画面にて「確定」が押された時

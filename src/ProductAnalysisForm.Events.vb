@@ -127,7 +127,7 @@ Partial Public Class ProductAnalysisForm
         Dim intI As Integer
 
         '' 使っていないファンクションを使用不可能にする
-        For intI = 1 To 24
+        For intI = 1 To C_MAX_Fkey
 
             CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
         Next
@@ -146,19 +146,19 @@ Partial Public Class ProductAnalysisForm
         '検索条件項目初期表示
         Call subInit_Control()
 
-        mblnFkeyUse(1) = True
-        mblnFkeyUse(3) = True
-        mblnFkeyUse(5) = True
-        mblnFkeyUse(6) = True
-        mblnFkeyUse(7) = True
-        mblnFkeyUse(8) = True
-        mblnFkeyUse(9) = True
-        mblnFkeyUse(12) = True
+        mblnFkeyUse(C_F終了) = True
+        mblnFkeyUse(C_F中止) = True
+        mblnFkeyUse(C_F印刷) = True
+        mblnFkeyUse(C_F即印刷) = True
+        mblnFkeyUse(C_FＰＤＦ) = True
+        mblnFkeyUse(C_FＣＳＶ) = True
+        mblnFkeyUse(C_F売価変更) = True
+        mblnFkeyUse(C_F実行) = True
         ''PGM固有設定
-        mblnFkeyUse(13) = True
+        mblnFkeyUse(C_F担当) = True
         ' This depends on mblnModeASP, which is decided at the end of Load. sub画面初期化 runs from
         ' Shown, after that.
-        mblnFkeyUse(17) = Not mblnModeASP
+        mblnFkeyUse(C_F設定) = Not mblnModeASP
         ''使っていないファンクションを使用不可能にする
         Call subFkey_Function()
         ''Grid初期化
@@ -180,28 +180,28 @@ Partial Public Class ProductAnalysisForm
         gudt検索条件 = Nothing
 
         'ラジオボタン-----------------------------------
-        rbn_商品コード別.Checked = gudtラジオボックス項目Data(1).mblnchkNm1_Chk
-        rbn_品番別.Checked = gudtラジオボックス項目Data(1).mblnchkNm2_Chk
+        rbn_商品コード別.Checked = gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk
+        rbn_品番別.Checked = gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm2_Chk
 
-        rbn_原価.Checked = gudtラジオボックス項目Data(2).mblnchkNm1_Chk
-        rbn_売価.Checked = gudtラジオボックス項目Data(2).mblnchkNm2_Chk
-        rbn_数量.Checked = gudtラジオボックス項目Data(2).mblnchkNm3_Chk
+        rbn_原価.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk
+        rbn_売価.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk
+        rbn_数量.Checked = gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk
 
         '共通条件---------------------------------------
-        For intI = 1 To 99
+        For intI = 1 To C_MAX_項目
             With Me
                 mblnChk_Cancel = True
                 Select Case intI
-                    Case 20
+                    Case C_年月日
                         'コントロールクリア
                         .txt売上期間_F.Text = Format(CDate(Format(Int(CInt(Format(Today, "yyyyMMdd")) / 100) * 100 + 1, "0000/00/00")), "yyyy/MM/dd")
                         .txt売上期間_T.Text = Format(Today, "yyyy/MM/dd")
-                    Case 11
+                    Case C_担当者
                         'コントロールクリア
                         .txtTanto.Text = CStr(0)
                         .lblTantoNM.Text = "指定なし"
 
-                    Case 1
+                    Case C_店舗
                         'コントロールのクリア
                         With gudt検索条件
                             .strTENPO_CD = ""
@@ -209,7 +209,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_店舗.Text = "0件"
 
-                    Case 8
+                    Case C_メーカー
                         'コントロールのクリア
                         With gudt検索条件
                             .strMAKER_CD = ""
@@ -218,7 +218,7 @@ Partial Public Class ProductAnalysisForm
                         .lbl選択件数_メーカー.Text = "0件"
 
 
-                    Case 7
+                    Case C_仕入先
                         'コントロールのクリア
                         With gudt検索条件
                             .strSIIRE_CD = ""
@@ -226,7 +226,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_仕入先.Text = "0件"
 
-                    Case 12
+                    Case C_クラス
                         'コントロールのクリア
                         With gudt検索条件
                             .strCLASS_CD = ""
@@ -234,7 +234,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_クラス.Text = "0件"
 
-                    Case 14
+                    Case C_レポート
                         'コントロールのクリア
                         With gudt検索条件
                             ' 動的なSQL項目
@@ -242,7 +242,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_レポート.Text = "0件"
 
-                    Case 19
+                    Case C_季節
                         'コントロールのクリア
                         With gudt検索条件
                             .strSEASON_CD = ""
@@ -250,7 +250,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_シーズン.Text = "0件"
 
-                    Case 6
+                    Case C_部門
                         'コントロールのクリア
                         With gudt検索条件
                             .strBUMON_CD = ""
@@ -258,7 +258,7 @@ Partial Public Class ProductAnalysisForm
                         End With
                         .lbl選択件数_部門.Text = "0件"
 
-                    Case 16
+                    Case C_品番
                         'コントロールのクリア
                         With gudt検索条件
                             .strHINBAN_CD = ""
@@ -343,7 +343,7 @@ Partial Public Class ProductAnalysisForm
             mblnChk_Cancel = False
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
 
-        ElseIf (intI = 1) Or (intI = 3) Or (intI = 13) Then
+        ElseIf (intI = C_F終了) Or (intI = C_F中止) Or (intI = C_F担当) Then
             NnsTextBox.NnsTextBox.NnsExitCheckSh = False
             '共通項目チェックの制御
             mblnChk_Cancel = True
@@ -354,15 +354,15 @@ Partial Public Class ProductAnalysisForm
     Private Sub CntFP_cntFkey_Down(intI As Integer) Handles CntFP.cntFkey_Down
 
         Select Case intI
-            Case 1 'Esc
+            Case C_F終了 'Esc
                 Me.Close()
-            Case 3 'Ins
+            Case C_F中止 'Ins
                 sub画面初期化()
                 CntFP.mcntFPstrMsg = ""
                 Call CntFP.cntsubFP_Disp(5)
                 Call subSetFocus_KeyControl()
 
-            Case 6
+            Case C_F即印刷
                 ' Print, PDF, CSV and preview all require rows in gdtbMain from a prior search.
                 If gdtbMain.Rows.Count = 0 Then
                     Dim strMSG As String
@@ -391,7 +391,7 @@ Partial Public Class ProductAnalysisForm
 
                 End If
 
-            Case 7
+            Case C_FＰＤＦ
                 'ＰＤＦ出力実行
                 If gdtbMain.Rows.Count = 0 Then
                     Dim strMSG As String
@@ -428,7 +428,7 @@ Partial Public Class ProductAnalysisForm
                 End If
 
 
-            Case 8
+            Case C_FＣＳＶ
                 If gdtbMain.Rows.Count = 0 Then
                     Dim strMSG As String
                     strMSG = "印刷するデータを検索してから行います。"
@@ -447,7 +447,7 @@ Partial Public Class ProductAnalysisForm
                 End If
 
 
-            Case 5 'Prev
+            Case C_F印刷 'Prev
                 If gdtbMain.Rows.Count = 0 Then
                     Dim strMSG As String
                     strMSG = "印刷するデータを検索してから行います。"
@@ -475,10 +475,10 @@ Partial Public Class ProductAnalysisForm
                     Call subSetFocus_KeyControl()
                 End If
 
-            Case 9
+            Case C_F売価変更
                 Call BaiinStart()
 
-            Case 12
+            Case C_F実行
                 ' Re-entry guard. The flag is cleared again at the end of this case.
                 If mblnDoubleAction Then Exit Sub
 
@@ -508,7 +508,7 @@ Partial Public Class ProductAnalysisForm
 
                 mblnDoubleAction = False
 
-            Case 13
+            Case C_F担当
                 mblnChk_Cancel = False '' マスターget時は False '$001
 
                 fnc検索ByMasterGet(-14, Nothing)
@@ -517,7 +517,7 @@ Partial Public Class ProductAnalysisForm
                 'フォーカスをセット
                 Call subSetFocus_KeyControl()
 
-            Case 17 ' F18:設定
+            Case C_F設定 ' F18:設定
                 Dim setForm As frmH2541MT_設定 = New frmH2541MT_設定()
                 setForm.ShowDialog()
                 setForm = Nothing
@@ -621,7 +621,7 @@ Partial Public Class ProductAnalysisForm
             Exit Sub
         End If
         ' The colon is removed from the group caption, so "X:" becomes "Xを選択してください。".
-        CntFP.mcntFPstrMsg = Replace(gudtラジオボックス項目Data(1).mstrGbxNm.Trim, ":", "") + "を選択してください。"
+        CntFP.mcntFPstrMsg = Replace(gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm.Trim, ":", "") + "を選択してください。"
         Call CntFP.cntsubFP_Disp(5)
     End Sub
 
@@ -760,42 +760,42 @@ Partial Public Class ProductAnalysisForm
         ' Each Tag selects the filter dialog, and its selected count is then shown on the matching
         ' label.
         Select Case CType(CType(sender, Control).Tag, Integer)
-            Case 1
+            Case C_店舗
                 Call Sub店舗自由選択()
                 lbl選択件数_店舗.Text = gudt検索条件.intTenpo_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 8
+            Case C_メーカー
                 Call Subメーカー自由選択()
                 lbl選択件数_メーカー.Text = gudt検索条件.intmaker_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 7
+            Case C_仕入先
                 Call Sub仕入先自由選択()
                 lbl選択件数_仕入先.Text = gudt検索条件.intSiire_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 12
+            Case C_クラス
                 Call Subクラス自由選択()
                 lbl選択件数_クラス.Text = gudt検索条件.intClass_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 14
+            Case C_レポート
                 Call Subレポート自由選択()
                 lbl選択件数_レポート.Text = gudt検索条件.intReport_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 19
+            Case C_季節
                 Call Sub季節自由選択()
                 lbl選択件数_シーズン.Text = gudt検索条件.intKisetu_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 6
+            Case C_部門
                 Call Sub部門自由選択()
                 lbl選択件数_部門.Text = gudt検索条件.intBumon_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 
-            Case 16
+            Case C_品番
                 Call Sub品番自由選択()
                 lbl選択件数_品番.Text = gudt検索条件.intHinban_Sel.ToString & "件"
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)

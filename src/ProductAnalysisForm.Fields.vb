@@ -33,11 +33,11 @@ Partial Public Class ProductAnalysisForm
     Private serializer As New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
 
     '↓****** 2014/05/15 標準版共通修正(CommonPG_H1001) ******
-    Dim mblnFkeyUse(24) As Boolean
+    Dim mblnFkeyUse(C_MAX_Fkey) As Boolean
     '↑****** 2014/05/15 ********************************
 
     '↓****** 2014/05/15 標準版共通修正(CommonPG_H1001) ******
-    Dim mctrlKey(99) As Control   'キー入力コントロール配列
+    Dim mctrlKey(C_MAX_項目) As Control   'キー入力コントロール配列
     Dim mblnDoubleAction As Boolean = False   '重複起動防止用
     '↑****** 2014/05/15 ********************************
 

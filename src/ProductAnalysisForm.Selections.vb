@@ -33,7 +33,7 @@ Partial Public Class ProductAnalysisForm
         ' left as it was; mstrCd and mstrNm stay empty.
         Select Case intSelectIndex
             Case 4, 10, 18, 20, 28
-                If gudt項目Data(1).mintFlag = 1 Then '店舗選択:ON時
+                If gudt項目Data(C_店舗).mintFlag = 1 Then '店舗選択:ON時
                 Else
                 End If
             Case Else
@@ -151,17 +151,17 @@ Partial Public Class ProductAnalysisForm
 
         ' The free selection dialog opens only in modes 10 and 11; any other mode leaves the
         ' stored conditions unchanged.
-        If gudt項目Data(12).mintFlag = 10 Or gudt項目Data(12).mintFlag = 11 Then
+        If gudt項目Data(C_クラス).mintFlag = 10 Or gudt項目Data(C_クラス).mintFlag = 11 Then
 
             udtFrmクラス選択 = New mFrmクラス選択
             With udtFrmクラス選択
                 ' Strips "*" and ":" from the item label for the dialog caption, e.g. "*クラス:"
                 ' becomes "クラス".
-                .mstr名称 = Replace(Replace(gudt項目Data(12).mstrName, "*", ""), ":", "")
+                .mstr名称 = Replace(Replace(gudt項目Data(C_クラス).mstrName, "*", ""), ":", "")
                 .mintClass_Max = gudt検索条件.intClass_Max
                 .mudtClass_SET = gudt検索条件.udtClass_SET
-                .mintClass_S = CInt(gudt項目Data(12).mlngInitFrom)
-                .mintClass_E = CInt(gudt項目Data(12).mlngInitTo)
+                .mintClass_S = CInt(gudt項目Data(C_クラス).mlngInitFrom)
+                .mintClass_E = CInt(gudt項目Data(C_クラス).mlngInitTo)
                 .ShowDialog()
                 If .mblnOutFlag = True Then
                     strCd = ""
@@ -196,11 +196,11 @@ Partial Public Class ProductAnalysisForm
     Public Sub Subレポート自由選択()
         Dim udtFrmレポート選択 As mFrmレポート選択
 
-        If gudt項目Data(14).mintFlag = 10 Or gudt項目Data(14).mintFlag = 11 Then
+        If gudt項目Data(C_レポート).mintFlag = 10 Or gudt項目Data(C_レポート).mintFlag = 11 Then
 
             udtFrmレポート選択 = New mFrmレポート選択
             With udtFrmレポート選択
-                .mstr名称 = Replace(Replace(gudt項目Data(14).mstrName, "*", ""), ":", "")
+                .mstr名称 = Replace(Replace(gudt項目Data(C_レポート).mstrName, "*", ""), ":", "")
                 .mstrReportCode = gudt検索条件.strReportCode
                 .ShowDialog()
                 If .mblnOutFlag = True Then
@@ -220,11 +220,11 @@ Partial Public Class ProductAnalysisForm
         Dim strCd As String
         Dim strBNM As String
 
-        If gudt項目Data(16).mintFlag = 10 Or gudt項目Data(16).mintFlag = 11 Then
+        If gudt項目Data(C_品番).mintFlag = 10 Or gudt項目Data(C_品番).mintFlag = 11 Then
 
             udtFrm品番選択 = New mFrm品番選択
             With udtFrm品番選択
-                .mstr名称 = Replace(Replace(gudt項目Data(16).mstrName, "*", ""), ":", "")
+                .mstr名称 = Replace(Replace(gudt項目Data(C_品番).mstrName, "*", ""), ":", "")
                 .mintBumon_Max = gudt検索条件.intHinban_Max
                 .mintGroup_Max = gudt検索条件.intGroup_Max
                 .mudtBUMON_SET = gudt検索条件.udtBUMON_SET
@@ -292,10 +292,10 @@ Partial Public Class ProductAnalysisForm
 
         With gFrm店舗選択
             .gobjcommDB = gobjCommDB
-            .mint店舗選択 = gudt項目Data(1).mintFlag
-            .mstr名称 = Replace(Replace(gudt項目Data(1).mstrName, "*", ""), ":", "")
-            .mintTenpo_S = CInt(gudt項目Data(1).mlngInitFrom)
-            .mintTenpo_E = CInt(gudt項目Data(1).mlngInitTo)
+            .mint店舗選択 = gudt項目Data(C_店舗).mintFlag
+            .mstr名称 = Replace(Replace(gudt項目Data(C_店舗).mstrName, "*", ""), ":", "")
+            .mintTenpo_S = CInt(gudt項目Data(C_店舗).mlngInitFrom)
+            .mintTenpo_E = CInt(gudt項目Data(C_店舗).mlngInitTo)
             .mintTenpo_Max = gudt検索条件.intTenpo_Max
             .gobjcommDB.mbln起動終了No_Log = True
 
@@ -331,24 +331,24 @@ Partial Public Class ProductAnalysisForm
         Dim strCd As String
         Dim strBNM As String
 
-        If gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11 Then
+        If gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11 Then
             With gFrm部門選択
                 .gobjcommDB = gobjCommDB
-                .mint部門選択 = gudt項目Data(6).mintFlag    '部門選択
-                .mstr名称 = Replace(Replace(gudt項目Data(6).mstrName, "*", ""), ":", "")
+                .mint部門選択 = gudt項目Data(C_部門).mintFlag    '部門選択
+                .mstr名称 = Replace(Replace(gudt項目Data(C_部門).mstrName, "*", ""), ":", "")
                 .mintBumon_Max = gudt検索条件.intBumon_Max
                 ' The group range is set only when item 5 is on. With mintToTxtFlag 0, the end
                 ' equals the start, so only one group is passed.
-                If gudt項目Data(5).mintFlag = 1 Then    '分類選択
-                    .mintGroup_S = CInt(gudt項目Data(5).mlngInitFrom)
-                    If gudt項目Data(5).mintToTxtFlag = 0 Then
-                        .mintGroup_E = CInt(gudt項目Data(5).mlngInitFrom)
+                If gudt項目Data(C_分類).mintFlag = 1 Then    '分類選択
+                    .mintGroup_S = CInt(gudt項目Data(C_分類).mlngInitFrom)
+                    If gudt項目Data(C_分類).mintToTxtFlag = 0 Then
+                        .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitFrom)
                     Else
-                        .mintGroup_E = CInt(gudt項目Data(5).mlngInitTo)
+                        .mintGroup_E = CInt(gudt項目Data(C_分類).mlngInitTo)
                     End If
                 End If
-                .mintBumon_S = CInt(gudt項目Data(6).mlngInitFrom)
-                .mintBumon_E = CInt(gudt項目Data(6).mlngInitTo)
+                .mintBumon_S = CInt(gudt項目Data(C_部門).mlngInitFrom)
+                .mintBumon_E = CInt(gudt項目Data(C_部門).mlngInitTo)
                 .gobjcommDB.mbln起動終了No_Log = True
 
                 .ShowDialog()

@@ -238,145 +238,145 @@ Partial Public Class ProductAnalysisForm
 
         '店舗
         strArray = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strArray, 1)
+        sub各項目定義変換処理(strArray, C_店舗)
 
         '年月
         strArray = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strArray, 2)
+        sub各項目定義変換処理(strArray, C_年月)
 
         '日付
         strArray = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strArray, 3)
+        sub各項目定義変換処理(strArray, C_日付)
 
         '大分類
         strArray = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strArray, 4)
+        sub各項目定義変換処理(strArray, C_大分)
 
         '分類
         strArray = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strArray, 5)
+        sub各項目定義変換処理(strArray, C_分類)
 
         '部門
         strArray = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strArray, 6)
+        sub各項目定義変換処理(strArray, C_部門)
 
         '仕入先
         strArray = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strArray, 7)
+        sub各項目定義変換処理(strArray, C_仕入先)
 
         'メーカー
         strArray = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strArray, 8)
+        sub各項目定義変換処理(strArray, C_メーカー)
 
         '商品
         strArray = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strArray, 9)
+        sub各項目定義変換処理(strArray, C_商品)
 
         '得意先
         strArray = Split(mXml画面定義.Xml得意先, ",")
-        sub各項目定義変換処理(strArray, 10)
+        sub各項目定義変換処理(strArray, C_得意先)
 
         '担当者
         strArray = Split(mXml画面定義.Xml担当者, ",")
-        sub各項目定義変換処理(strArray, 11)
+        sub各項目定義変換処理(strArray, C_担当者)
 
         'クラス
         strArray = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strArray, 12)
+        sub各項目定義変換処理(strArray, C_クラス)
 
         '委託
         strArray = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strArray, 13)
+        sub各項目定義変換処理(strArray, C_委託)
 
         'レポート
         strArray = Split(mXml画面定義.Xmlレポート, ",")
-        sub各項目定義変換処理(strArray, 14)
+        sub各項目定義変換処理(strArray, C_レポート)
 
         'レジ
         strArray = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strArray, 15)
+        sub各項目定義変換処理(strArray, C_レジ)
 
         '品番
         strArray = Split(mXml画面定義.Xml品番, ",")
-        sub各項目定義変換処理(strArray, 16)
+        sub各項目定義変換処理(strArray, C_品番)
 
         'カラー
         strArray = Split(mXml画面定義.Xmlカラー, ",")
-        sub各項目定義変換処理(strArray, 17)
+        sub各項目定義変換処理(strArray, C_カラー)
 
         'サイズ
         strArray = Split(mXml画面定義.Xmlサイズ, ",")
-        sub各項目定義変換処理(strArray, 18)
+        sub各項目定義変換処理(strArray, C_サイズ)
 
         '季節
         strArray = Split(mXml画面定義.Xml季節, ",")
-        sub各項目定義変換処理(strArray, 19)
+        sub各項目定義変換処理(strArray, C_季節)
 
         '年月日
         strArray = Split(mXml画面定義.Xml年月日, ",")
-        sub各項目定義変換処理(strArray, 20)
+        sub各項目定義変換処理(strArray, C_年月日)
 
         '年月日２
         strArray = Split(mXml画面定義.Xml年月日２, ",")
-        sub各項目定義変換処理(strArray, 21)
+        sub各項目定義変換処理(strArray, C_年月日２)
 
         '年月日3
         strArray = Split(mXml画面定義.Xml年月日３, ",")
-        sub各項目定義変換処理(strArray, 22)
+        sub各項目定義変換処理(strArray, C_年月日３)
 
         '年月日4
         strArray = Split(mXml画面定義.Xml年月日４, ",")
-        sub各項目定義変換処理(strArray, 23)
+        sub各項目定義変換処理(strArray, C_年月日４)
 
         '年月日5
         strArray = Split(mXml画面定義.Xml年月日５, ",")
-        sub各項目定義変換処理(strArray, 24)
+        sub各項目定義変換処理(strArray, C_年月日５)
 
         '店舗1
         strArray = Split(mXml画面定義.Xml店舗１, ",")
         ' Indexes 25 and 26 receive no row here. gudt項目Data needs at least 29 elements, because
         ' 店舗１ goes to 27 and テンダー to 28.
-        sub各項目定義変換処理(strArray, 27)
+        sub各項目定義変換処理(strArray, C_店舗１)
 
         'テンダー
         strArray = Split(mXml画面定義.Xmlテンダー, ",")                                          'Add 2013/02/19
-        sub各項目定義変換処理(strArray, 28)                                                      'Add 2013/02/19
+        sub各項目定義変換処理(strArray, C_テンダー)                                                      'Add 2013/02/19
 
         'チェックボックス
         strArray = Split(mXml画面定義.Xmlチェック1, ",")
         ' Check box, radio and report header records are numbered from 1, each through its own
         ' conversion routine.
-        subチェックボックス定義変換処理(strArray, 1)
+        subチェックボックス定義変換処理(strArray, C_チェック1)
 
         strArray = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strArray, 2)
+        subチェックボックス定義変換処理(strArray, C_チェック2)
 
         '出力単位ラジオボックス
         strArray = Split(mXml画面定義.Xmlラジオ1, ",")
         ' Radio 1 holds the output unit (商品コード別, 品番別). Radio 2 holds the inventory-turnover basis
         ' (原価, 売価, 数量).
-        subラジオボックス定義変換処理(strArray, 1)
+        subラジオボックス定義変換処理(strArray, C_ラジオ1)
 
         '在庫回転率ラジオボックス
         strArray = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strArray, 2)
+        subラジオボックス定義変換処理(strArray, C_ラジオ2)
 
         'ラジオボックス
         strArray = Split(mXml画面定義.Xmlラジオ3, ",")
-        subラジオボックス定義変換処理(strArray, 3)
+        subラジオボックス定義変換処理(strArray, C_ラジオ3)
 
         '帳票ヘッダー
         strArray = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strArray, 1)
+        sub帳票ヘッダー項目定義変換処理(strArray, C_ヘッダー1)
 
         strArray = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strArray, 2)
+        sub帳票ヘッダー項目定義変換処理(strArray, C_ヘッダー2)
 
         strArray = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strArray, 3)
+        sub帳票ヘッダー項目定義変換処理(strArray, C_ヘッダー3)
 
         strArray = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strArray, 4)
+        sub帳票ヘッダー項目定義変換処理(strArray, C_ヘッダー4)
 
         'プリンター名称
         gstrPrinterNm = mXml画面定義.Xmlプリンター
