@@ -6,9 +6,6 @@ Partial Public Class ProductAnalysisForm
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ExportCsv()
-        Dim strCSV書出ファイル名 As String
-        Dim intCSV書出ステータス As Integer
-
         '================================================================================
         'ＣＳＶレイアウト書出し
         'pfcCSV_Write_Main()
@@ -55,9 +52,7 @@ Partial Public Class ProductAnalysisForm
         '   返り値   --> mstrCSV_Write_File_Name         :書き出したフルパスファイル名
         '               mintCSV_Write_Status            :'0'=成功　'1'=キャンセル　'2'=失敗  '3'=初期失敗
 
-        strCSV書出ファイル名 = gobjCommDB.mstrCSV_Write_File_Name
-        intCSV書出ステータス = gobjCommDB.mintCSV_Write_Status
-        Select Case intCSV書出ステータス
+        Select Case gobjCommDB.mintCSV_Write_Status
             ' Only status 0 writes the data. If either the heading or the item write fails, the
             ' user sees its MsgBox instead of the completion message, and the last path is not
             ' saved.
@@ -244,10 +239,7 @@ Partial Public Class ProductAnalysisForm
     ''' <remarks></remarks>
     Private Function fncCSV_Write_Item() As Boolean
         Dim strdata As String
-        Dim intColMAX As Integer
         Dim intREC_Cont As Integer = 0
-
-        intColMAX = gdtbMain.Columns.Count
 
         With CntFP
             ' The progress bar total is the row count, and the count is moved on before each

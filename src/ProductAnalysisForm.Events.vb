@@ -289,9 +289,7 @@ Partial Public Class ProductAnalysisForm
 
 #Region "フォームイベント"
     Private Sub frmH2541MT_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        Dim KeyCode_ As Keys = e.KeyCode
-
-        Select Case KeyCode_
+        Select Case e.KeyCode
             Case Keys.ShiftKey
                 CntFP.cntsubFP_Disp(2)
                 ' 該当するファンクションキーのチェック
@@ -365,9 +363,7 @@ Partial Public Class ProductAnalysisForm
             Case C_F即印刷
                 ' Print, PDF, CSV and preview all require rows in gdtbMain from a prior search.
                 If gdtbMain.Rows.Count = 0 Then
-                    Dim strMSG As String
-                    strMSG = "印刷するデータを検索してから行います。"
-                    MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("印刷するデータを検索してから行います。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
                 Else
                     Me.Cursor = Cursors.WaitCursor
@@ -394,9 +390,7 @@ Partial Public Class ProductAnalysisForm
             Case C_FＰＤＦ
                 'ＰＤＦ出力実行
                 If gdtbMain.Rows.Count = 0 Then
-                    Dim strMSG As String
-                    strMSG = "印刷するデータを検索してから行います。"
-                    MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("印刷するデータを検索してから行います。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     With gobjCommDB
                         If .FncGET_MSG(28, 28) Then  '' ＰＤＦ出力を行いますか？
@@ -430,9 +424,7 @@ Partial Public Class ProductAnalysisForm
 
             Case C_FＣＳＶ
                 If gdtbMain.Rows.Count = 0 Then
-                    Dim strMSG As String
-                    strMSG = "印刷するデータを検索してから行います。"
-                    MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("印刷するデータを検索してから行います。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     Me.Cursor = Cursors.WaitCursor
                     Call ExportCsv()
@@ -449,9 +441,7 @@ Partial Public Class ProductAnalysisForm
 
             Case C_F印刷 'Prev
                 If gdtbMain.Rows.Count = 0 Then
-                    Dim strMSG As String
-                    strMSG = "印刷するデータを検索してから行います。"
-                    MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("印刷するデータを検索してから行います。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     Me.Cursor = Cursors.WaitCursor
 
@@ -476,7 +466,7 @@ Partial Public Class ProductAnalysisForm
                 End If
 
             Case C_F売価変更
-                Call BaiinStart()
+                Call StartPriceChange()
 
             Case C_F実行
                 ' Re-entry guard. The flag is cleared again at the end of this case.
@@ -530,7 +520,7 @@ Partial Public Class ProductAnalysisForm
 
     End Sub
 
-    Private Sub BaiinStart()
+    Private Sub StartPriceChange()
 
         Dim dtCurrent As GrapeCity.Win.MultiRow.Row = mrsMEISAI.CurrentRow
 
@@ -561,12 +551,10 @@ Partial Public Class ProductAnalysisForm
             p.StartInfo.Arguments = arg
             p.EnableRaisingEvents = True
 
-            Dim d_ As Action(Of Boolean) = AddressOf SetFormEnabled
-
             ' Exited is raised on a thread-pool thread, so Invoke moves the re-enable onto the UI
             ' thread, after this method has disabled the form. The handler is attached before Start
             ' so that a quick exit is not missed; Exited fires only because EnableRaisingEvents is set.
-            AddHandler p.Exited, Sub(sender As Object, e As EventArgs) Me.Invoke(d_, True)
+            AddHandler p.Exited, Sub(sender As Object, e As EventArgs) Me.Invoke(New Action(Of Boolean)(AddressOf SetFormEnabled), True)
 
             Dim rtn As Boolean
             Try
@@ -580,7 +568,7 @@ Partial Public Class ProductAnalysisForm
 
             ' The form is disabled only after Start has returned True. A failed or throwing start
             ' leaves it usable.
-            d_.Invoke(False)
+            SetFormEnabled(False)
 
         End If
 
@@ -589,7 +577,7 @@ Partial Public Class ProductAnalysisForm
     End Sub
 
 
-    Private Sub HeddaControl_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HeaderControl_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
         txtTanto.GotFocus, txt売上期間_T.GotFocus, txt売上期間_F.GotFocus, btn選択_店舗.GotFocus, btn選択_クラス.GotFocus, _
         btn選択_仕入先.GotFocus, btn選択_メーカー.GotFocus, btn選択_品番.GotFocus, btn選択_部門.GotFocus, _
         btn選択_シーズン.GotFocus, btn選択_レポート.GotFocus
@@ -613,7 +601,7 @@ Partial Public Class ProductAnalysisForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub HeddaControl_GotFocus_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HeaderControl_GotFocus_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
        rbn_品番別.GotFocus, rbn_商品コード別.GotFocus
 
         If gblnFlgGuidMsg残す Then
@@ -639,7 +627,7 @@ Partial Public Class ProductAnalysisForm
     End Sub
 
 
-    Private Sub HeddaControl_GotFocus_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HeaderControl_GotFocus_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
       rbn_数量.GotFocus, rbn_売価.GotFocus, rbn_原価.GotFocus
 
         If gblnFlgGuidMsg残す Then
@@ -882,7 +870,7 @@ Partial Public Class ProductAnalysisForm
             mrsMEISAI.ColumnHeaders(0).Cells(e.CellIndex).Style.BackColor = Color.Peru
 
             Me.mrsMEISAI.DataSource = gdtbMain
-            Call CType(Me.mrsMEISAI, Control).Refresh()
+            Call Me.mrsMEISAI.Refresh()
         End If
 
 
@@ -904,9 +892,9 @@ Partial Public Class ProductAnalysisForm
         ' Opens the viewer only for a loaded image. ErrorImage is what the PictureBox shows when
         ' loading failed.
         If PictureBox1.Image IsNot Nothing AndAlso PictureBox1.Image.Equals(PictureBox1.ErrorImage) = False Then
-            Dim ff As New ImageViewer
-            ff.Image = PictureBox1.Image
-            ff.ShowDialog(Me)
+            Dim frmViewer As New ImageViewer
+            frmViewer.Image = PictureBox1.Image
+            frmViewer.ShowDialog(Me)
         End If
 
     End Sub
@@ -919,10 +907,10 @@ Partial Public Class ProductAnalysisForm
             Dim HB As String = CType(mrsMEISAI.Rows(e.RowIndex).Cells("HINBAN").Value, String)
             Dim mkr As Integer = CType(mrsMEISAI.Rows(e.RowIndex).Cells("MAKER").Value, Integer)
 
-            Dim f As New H8410MT.frmH8410MT
-            f.mintMAKER = mkr
-            f.mstrHINBAN = HB
-            f.ShowDialog()
+            Dim frmDetail As New H8410MT.frmH8410MT
+            frmDetail.mintMAKER = mkr
+            frmDetail.mstrHINBAN = HB
+            frmDetail.ShowDialog()
 
             Refresh()
 

@@ -16,10 +16,6 @@ Partial Public Class ProductAnalysisForm
 
     Private Function fnc検索条件チェック() As Boolean
 
-        Dim ErrMessage As String
-
-        ErrMessage = ""
-
         ' Any state other than part number checked counts as by-product.
         If Me.rbn_品番別.Checked = True Then
             gudt検索条件.bln品番別 = True
@@ -34,10 +30,8 @@ Partial Public Class ProductAnalysisForm
             gudt検索条件.int売上期間_F = fncCheck_CInt(Me.txt売上期間_F.Text)
             gudt検索条件.int売上期間_T = fncCheck_CInt(Me.txt売上期間_T.Text)
         Else
-            ErrMessage = "売上期間の範囲指定に誤りがあります。"
-
             'メッセージ出力
-            MessageBox.Show(ErrMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show("売上期間の範囲指定に誤りがあります。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Me.txt売上期間_F.Focus()
             Return False
         End If

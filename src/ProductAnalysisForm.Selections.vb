@@ -379,8 +379,6 @@ Partial Public Class ProductAnalysisForm
 #End Region
 
     Private Function fncPDFFile_Out() As Integer
-        Dim strFileName As String
-
         ' Full-width and half-width spaces are removed from the header title. For example, "売上 分析"
         ' with program ID "P01" gives the file "売上分析_P01.PDF".
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -390,7 +388,6 @@ Partial Public Class ProductAnalysisForm
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         ' The return value is the write status read back after pfcCSV_Write_Main, and it selects
         ' the message shown below.
         fncPDFFile_Out = gobjCommDB.mintCSV_Write_Status
