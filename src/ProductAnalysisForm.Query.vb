@@ -22,7 +22,6 @@ Partial Public Class ProductAnalysisForm
 
         Dim objCmd As New Oracle.DataAccess.Client.OracleCommand
 
-        Dim intWork As Integer
         Dim intListCNT As Integer = 0
 
         '2016.01.22
@@ -39,25 +38,20 @@ Partial Public Class ProductAnalysisForm
         'TRAN売上月と在庫の月の対応を修正
         'END
         '------------------------------------------------
-        Dim sglArari As Decimal
-        Dim sglUriUkei_All As Decimal
-        Dim sglSirDkKi_All As Decimal
-        Dim sglKousaHiritsu As Decimal
+        Dim decUriUkei_All As Decimal
+        Dim decSirDkKi_All As Decimal
+        Dim decKousaHiritsu As Decimal
 
-        Dim sglZaikoHi_Num As Decimal
-        Dim sglZaikoHi_Day As Decimal
-        Dim sglRiekiKoken As Decimal
+        Dim decZaikoHi_Num As Decimal
+        Dim decZaikoHi_Day As Decimal
+        Dim decRiekiKoken As Decimal
 
-        Dim sglSplit1 As Decimal = 0
-        Dim sglSplit2 As Decimal = 0
+        Dim decSplit1 As Decimal = 0
+        Dim decSplit2 As Decimal = 0
 
-        Dim sglRitsu_Riekiritsu As Decimal
-        Dim sglRitsu_Neirerirtsu As Decimal
-        Dim sglRitsu_Hudairitsu As Decimal
-
-        Dim strHINBAN_GET As String
-        Dim strIDO_JAN_TMP As String
-        Dim strUnyouKbn As String
+        Dim decRitsu_Riekiritsu As Decimal
+        Dim decRitsu_Neirerirtsu As Decimal
+        Dim decRitsu_Hudairitsu As Decimal
 
         Dim strSQL_TRAN As String
         Dim strSQL_ZAIKO As String
@@ -70,40 +64,30 @@ Partial Public Class ProductAnalysisForm
 
         Dim dtrTempData As DataRow
 
-        Dim strGetDate_s As String
-        Dim strGetDate_e As String
-
         Dim strWork2 As String = ""
 
         intWORK_Start_s = 0
         intWORK_End_s = 0
         intUriKikann = 0
         intZaikoKikann = 0
-        intWork = 0
 
-        sglUriUkei_All = 0
-        sglSirDkKi_All = 0
-        sglArari = 0
-        sglRitsu_Riekiritsu = 0
-        sglRitsu_Neirerirtsu = 0
-        sglRitsu_Hudairitsu = 0
-        sglZaikoHi_Num = 0
-        sglZaikoHi_Day = 0
-        sglKousaHiritsu = 0
-        sglRiekiKoken = 0
+        decUriUkei_All = 0
+        decSirDkKi_All = 0
+        decRitsu_Riekiritsu = 0
+        decRitsu_Neirerirtsu = 0
+        decRitsu_Hudairitsu = 0
+        decZaikoHi_Num = 0
+        decZaikoHi_Day = 0
+        decKousaHiritsu = 0
+        decRiekiKoken = 0
 
         strSQL_ALL = ""
         strSQL_TRAN = ""
-        strHINBAN_GET = ""
         strSQL_ZAIKO = ""
-        strIDO_JAN_TMP = ""
         strSQL_BAIHN = ""
         strSQL_HINBAN = ""
         strSQL_uri_all = ""
         strSQL_sir_all = ""
-        strUnyouKbn = ""
-        strGetDate_s = ""
-        strGetDate_e = ""
 
         'ADD 2017.07 帳票の在庫日数に対する各項目を期間の月数で算出するため
         '-------------------------------------
@@ -479,38 +463,38 @@ Partial Public Class ProductAnalysisForm
             If CDec(objDataReader("URI_KI_UKEI_ALL")) = 0 Then
                 ' Reset because a value left from the previous row would otherwise feed
                 ' RIEKI_KOKENDO below; KOSEI_URIAGE itself stays unset.
-                sglUriUkei_All = 0
+                decUriUkei_All = 0
             Else
                 ' Share of the sales total in percent, e.g. 250 of 1000 gives 25, then rounded
                 ' with mintInKETA 3.
-                sglSplit1 = (CDec(objDataReader("URI_KI_UKEI")) * 100) / CDec(objDataReader("URI_KI_UKEI_ALL"))
+                decSplit1 = (CDec(objDataReader("URI_KI_UKEI")) * 100) / CDec(objDataReader("URI_KI_UKEI_ALL"))
 
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1
+                    .mdecInData = decSplit1
                     .mintInType = 1
                     .mintInKETA = 3
                     Call .sub4Out5In()
 
-                    sglUriUkei_All = .mdecOutData
-                    dtrTempData.Item("KOSEI_URIAGE") = sglUriUkei_All
+                    decUriUkei_All = .mdecOutData
+                    dtrTempData.Item("KOSEI_URIAGE") = decUriUkei_All
                 End With
             End If
 
             '構成比（仕入）
             If CDec(objDataReader("SIR_KI_DKEI_ALL")) = 0 Then
-                sglSirDkKi_All = 0
+                decSirDkKi_All = 0
             Else
-                sglSplit1 = (CDec(objDataReader("SIR_KI_DKEI")) * 100) / CDec(objDataReader("SIR_KI_DKEI_ALL"))
+                decSplit1 = (CDec(objDataReader("SIR_KI_DKEI")) * 100) / CDec(objDataReader("SIR_KI_DKEI_ALL"))
 
                 '端数処理
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1
+                    .mdecInData = decSplit1
                     .mintInType = 1
                     .mintInKETA = 3
                     Call .sub4Out5In()
 
-                    sglSirDkKi_All = .mdecOutData
-                    dtrTempData.Item("KOSEI_SIIRE") = sglSirDkKi_All
+                    decSirDkKi_All = .mdecOutData
+                    dtrTempData.Item("KOSEI_SIIRE") = decSirDkKi_All
                 End With
             End If
 
@@ -539,59 +523,59 @@ Partial Public Class ProductAnalysisForm
 
             '率（利益）
             If CDec(objDataReader("URI_UKEI")) = 0 Then
-                sglRitsu_Riekiritsu = 0
+                decRitsu_Riekiritsu = 0
             Else
                 ' Margin rate, e.g. retail 1000 and cost 600 give 40.
-                sglSplit1 = ((CDec(objDataReader("URI_UKEI")) - CDec(objDataReader("URI_DKEI"))) * 100) / CDec(objDataReader("URI_UKEI"))
+                decSplit1 = ((CDec(objDataReader("URI_UKEI")) - CDec(objDataReader("URI_DKEI"))) * 100) / CDec(objDataReader("URI_UKEI"))
 
                 '端数処理
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1
+                    .mdecInData = decSplit1
                     .mintInType = 1
                     .mintInKETA = 1
                     Call .sub4Out5In()
 
-                    sglRitsu_Riekiritsu = .mdecOutData
-                    dtrTempData.Item("RITSU_RIEKI") = sglRitsu_Riekiritsu
+                    decRitsu_Riekiritsu = .mdecOutData
+                    dtrTempData.Item("RITSU_RIEKI") = decRitsu_Riekiritsu
                 End With
             End If
 
             ' Markup rate over stock, sales and discounts, e.g. stock 500/300, sales 1000/600 and
             ' discount 100 give 700 / 1600 = 43.75 before rounding.
-            sglSplit1 = CDec(objDataReader("ZAI_UKEI")) + CDec(objDataReader("URI_UKEI")) + CDec(objDataReader("URI_NEBK"))
+            decSplit1 = CDec(objDataReader("ZAI_UKEI")) + CDec(objDataReader("URI_UKEI")) + CDec(objDataReader("URI_NEBK"))
             '率（値入高）
-            If sglSplit1 = 0 Then
-                sglRitsu_Neirerirtsu = 0
+            If decSplit1 = 0 Then
+                decRitsu_Neirerirtsu = 0
             Else
-                sglSplit2 = (CDec(objDataReader("ZAI_UKEI")) - CDec(objDataReader("ZAI_DKEI"))) + (CDec(objDataReader("URI_UKEI")) - CDec(objDataReader("URI_DKEI"))) + CDec(objDataReader("URI_NEBK"))
+                decSplit2 = (CDec(objDataReader("ZAI_UKEI")) - CDec(objDataReader("ZAI_DKEI"))) + (CDec(objDataReader("URI_UKEI")) - CDec(objDataReader("URI_DKEI"))) + CDec(objDataReader("URI_NEBK"))
 
                 '端数処理
                 With gobj共通4Out5in
-                    .mdecInData = (sglSplit2 * 100) / sglSplit1
+                    .mdecInData = (decSplit2 * 100) / decSplit1
                     .mintInType = 1
                     .mintInKETA = 1
                     Call .sub4Out5In()
 
-                    sglRitsu_Neirerirtsu = .mdecOutData
-                    dtrTempData.Item("RITSU_NEIRE") = sglRitsu_Neirerirtsu
+                    decRitsu_Neirerirtsu = .mdecOutData
+                    dtrTempData.Item("RITSU_NEIRE") = decRitsu_Neirerirtsu
                 End With
             End If
 
             '率（札入）
             If CDec(objDataReader("SIR_UKEI")) = 0 Then
-                sglRitsu_Hudairitsu = 0
+                decRitsu_Hudairitsu = 0
             Else
-                sglSplit1 = ((CDec(objDataReader("SIR_UKEI")) - CDec(objDataReader("SIR_DKEI"))) * 100) / CDec(objDataReader("SIR_UKEI"))
+                decSplit1 = ((CDec(objDataReader("SIR_UKEI")) - CDec(objDataReader("SIR_DKEI"))) * 100) / CDec(objDataReader("SIR_UKEI"))
 
                 '端数処理
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1
+                    .mdecInData = decSplit1
                     .mintInType = 1
                     .mintInKETA = 1
                     Call .sub4Out5In()
 
-                    sglRitsu_Hudairitsu = .mdecOutData
-                    dtrTempData.Item("RITSU_HUDAIRE") = sglRitsu_Hudairitsu
+                    decRitsu_Hudairitsu = .mdecOutData
+                    dtrTempData.Item("RITSU_HUDAIRE") = decRitsu_Hudairitsu
                 End With
             End If
 
@@ -599,89 +583,89 @@ Partial Public Class ProductAnalysisForm
             ' Turnover annualised over the stock period, e.g. sales 600, opening 200 and closing
             ' 400 (average 300), length 73 give 600 × 365 / (300 × 73) = 10.
             If gudt検索条件.bln在庫回転率_原価 = True Then
-                sglSplit1 = (CDec(objDataReader("URI_KI_DKEI")) * 365)
-                sglSplit2 = (CDec(objDataReader("ZAI_KI_DKEI")) + CDec(objDataReader("ZAI_DKEI"))) / 2 * intZaikoKikann
+                decSplit1 = (CDec(objDataReader("URI_KI_DKEI")) * 365)
+                decSplit2 = (CDec(objDataReader("ZAI_KI_DKEI")) + CDec(objDataReader("ZAI_DKEI"))) / 2 * intZaikoKikann
 
             ElseIf gudt検索条件.bln在庫回転率_売価 = True Then
-                sglSplit1 = (CDec(objDataReader("URI_KI_UKEI")) * 365)
-                sglSplit2 = (CDec(objDataReader("ZAI_KI_UKEI")) + CDec(objDataReader("ZAI_UKEI"))) / 2 * intZaikoKikann
+                decSplit1 = (CDec(objDataReader("URI_KI_UKEI")) * 365)
+                decSplit2 = (CDec(objDataReader("ZAI_KI_UKEI")) + CDec(objDataReader("ZAI_UKEI"))) / 2 * intZaikoKikann
             Else
-                sglSplit1 = (CDec(objDataReader("URI_KI_KOSU")) * 365)
-                sglSplit2 = (CDec(objDataReader("ZAI_KI_KOSU")) + CDec(objDataReader("ZAI_KOSU"))) / 2 * intZaikoKikann
+                decSplit1 = (CDec(objDataReader("URI_KI_KOSU")) * 365)
+                decSplit2 = (CDec(objDataReader("ZAI_KI_KOSU")) + CDec(objDataReader("ZAI_KOSU"))) / 2 * intZaikoKikann
             End If
             '在庫回転率
-            If sglSplit2 = 0 Then
-                sglZaikoHi_Day = 0
+            If decSplit2 = 0 Then
+                decZaikoHi_Day = 0
             Else
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1 / sglSplit2
+                    .mdecInData = decSplit1 / decSplit2
                     .mintInType = 1
                     .mintInKETA = 1
                     Call .sub4Out5In()
 
-                    sglZaikoHi_Day = .mdecOutData
-                    dtrTempData.Item("ZAIKO_KAITENRITSU") = sglZaikoHi_Day
+                    decZaikoHi_Day = .mdecOutData
+                    dtrTempData.Item("ZAIKO_KAITENRITSU") = decZaikoHi_Day
                 End With
             End If
             '在庫日数
             If gudt検索条件.bln在庫回転率_原価 = True Then
                 ' Stock days use closing stock against sales of the requested period, e.g. stock
                 ' 300, sales 600 and length 30 give 15.
-                sglSplit1 = (CDec(objDataReader("ZAI_DKEI")) * intUriKikann)
-                sglSplit2 = CDec(objDataReader("URI_DKEI"))
+                decSplit1 = (CDec(objDataReader("ZAI_DKEI")) * intUriKikann)
+                decSplit2 = CDec(objDataReader("URI_DKEI"))
 
             ElseIf gudt検索条件.bln在庫回転率_売価 = True Then
-                sglSplit1 = (CDec(objDataReader("ZAI_UKEI")) * intUriKikann)
-                sglSplit2 = CDec(objDataReader("URI_UKEI"))
+                decSplit1 = (CDec(objDataReader("ZAI_UKEI")) * intUriKikann)
+                decSplit2 = CDec(objDataReader("URI_UKEI"))
             Else
-                sglSplit1 = (CDec(objDataReader("ZAI_KOSU")) * intUriKikann)
-                sglSplit2 = CDec(objDataReader("URI_KOSU"))
+                decSplit1 = (CDec(objDataReader("ZAI_KOSU")) * intUriKikann)
+                decSplit2 = CDec(objDataReader("URI_KOSU"))
             End If
 
-            If sglSplit2 = 0 Then
-                sglZaikoHi_Num = 0
+            If decSplit2 = 0 Then
+                decZaikoHi_Num = 0
             Else
                 With gobj共通4Out5in
-                    .mdecInData = sglSplit1 / sglSplit2
+                    .mdecInData = decSplit1 / decSplit2
                     .mintInType = 1
                     .mintInKETA = 1
                     Call .sub4Out5In()
 
-                    sglZaikoHi_Num = .mdecOutData
+                    decZaikoHi_Num = .mdecOutData
                 End With
                 ' Written only when sales are nonzero; otherwise the column is left unset.
-                dtrTempData.Item("ZAIKO_NISSU") = sglZaikoHi_Num
+                dtrTempData.Item("ZAIKO_NISSU") = decZaikoHi_Num
 
             End If
 
             ' Both factors are assigned in every branch above, so this uses this row's values even
             ' when they are 0, e.g. 40 × 10 = 400.
-            sglSplit1 = CDec(sglRitsu_Riekiritsu) * CDec(sglZaikoHi_Day)
+            decSplit1 = decRitsu_Riekiritsu * decZaikoHi_Day
 
             With gobj共通4Out5in
-                .mdecInData = sglSplit1
+                .mdecInData = decSplit1
                 .mintInType = 1
                 .mintInKETA = 1
                 Call .sub4Out5In()
 
 
-                sglKousaHiritsu = .mdecOutData
-                dtrTempData.Item("KOUSA_HIRITSU") = sglKousaHiritsu
+                decKousaHiritsu = .mdecOutData
+                dtrTempData.Item("KOUSA_HIRITSU") = decKousaHiritsu
             End With
 
 
             ' Profit contribution is the sales share times the cross ratio, e.g. 25 × 400 = 10000;
             ' always written.
-            sglSplit1 = CDec(sglUriUkei_All) * CDec(sglKousaHiritsu)
+            decSplit1 = decUriUkei_All * decKousaHiritsu
 
             With gobj共通4Out5in
-                .mdecInData = sglSplit1
+                .mdecInData = decSplit1
                 .mintInType = 1
                 .mintInKETA = 1
                 Call .sub4Out5In()
 
-                sglRiekiKoken = .mdecOutData
-                dtrTempData.Item("RIEKI_KOKENDO") = sglRiekiKoken
+                decRiekiKoken = .mdecOutData
+                dtrTempData.Item("RIEKI_KOKENDO") = decRiekiKoken
             End With
 
             gdtbMain.Rows.Add(dtrTempData)

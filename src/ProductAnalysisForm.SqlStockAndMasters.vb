@@ -408,13 +408,9 @@ Partial Public Class ProductAnalysisForm
 
     '品番マスタを参照するSQL文
     Private Function fncSQL_HINBAN() As String
-        Dim intWk開始日付 As Integer = 0
-        Dim intWk終了日付 As Integer = 0
         Dim strWkWHERE_MAKER As String = ""
         Dim strWkWHERE_HINBAN As String = ""
 
-        intWk開始日付 = fncCheck_CInt(txt売上期間_F.Text)
-        intWk終了日付 = fncCheck_CInt(txt売上期間_T.Text)
 
         If gudt検索条件.intmaker_Sel <> 0 Then
             strWkWHERE_MAKER = "  AND  hin.MAKER  IN(" & gudt検索条件.strMAKER_CD & ")" & vbNewLine
@@ -464,35 +460,35 @@ Partial Public Class ProductAnalysisForm
         Dim strWkWHERE_REPORT2 As String = ""
         Dim strWkAry_REPLACE() As String
         Dim strWkAry_SPLIT() As String
-        Dim lngI As Integer = 0
-        Dim lngJ As Integer = 0
-        Dim lngK As Integer = 0
-        Dim lngL As Integer = 0
+        Dim intI As Integer = 0
+        Dim intJ As Integer = 0
+        Dim intK As Integer = 0
+        Dim intL As Integer = 0
 
         '-- 通常のレポート --
-        For lngI = 0 To gudt検索条件.strReportCode.Length - 1
+        For intI = 0 To gudt検索条件.strReportCode.Length - 1
             'レポートコードを","で分割
-            strWkAry_REPLACE = Split(gudt検索条件.strReportCode(lngI), ",")
-            For lngJ = 0 To strWkAry_REPLACE.Length - 1
-                If InStr(strWkAry_REPLACE(lngJ), "-") = 0 Then
+            strWkAry_REPLACE = Split(gudt検索条件.strReportCode(intI), ",")
+            For intJ = 0 To strWkAry_REPLACE.Length - 1
+                If InStr(strWkAry_REPLACE(intJ), "-") = 0 Then
                     If strWkWHERE_REPORT <> "" Then
                         strWkWHERE_REPORT = strWkWHERE_REPORT & ","
                     End If
-                    strWkWHERE_REPORT = strWkWHERE_REPORT & strWkAry_REPLACE(lngJ)
+                    strWkWHERE_REPORT = strWkWHERE_REPORT & strWkAry_REPLACE(intJ)
                 End If
             Next
         Next
 
         '-- FROM-TOのレポート --
-        For lngK = 0 To gudt検索条件.strReportCode.Length - 1
+        For intK = 0 To gudt検索条件.strReportCode.Length - 1
             'レポートコードを","で分割
-            strWkAry_REPLACE = Split(gudt検索条件.strReportCode(lngK), ",")
-            For lngL = 0 To strWkAry_REPLACE.Length - 1
-                If InStr(strWkAry_REPLACE(lngL), "-") <> 0 Then
+            strWkAry_REPLACE = Split(gudt検索条件.strReportCode(intK), ",")
+            For intL = 0 To strWkAry_REPLACE.Length - 1
+                If InStr(strWkAry_REPLACE(intL), "-") <> 0 Then
                     If strWkWHERE_REPORT2 <> "" Then
                         strWkWHERE_REPORT2 = strWkWHERE_REPORT2 & " OR "
                     End If
-                    strWkAry_SPLIT = Split(strWkAry_REPLACE(lngL), "-")
+                    strWkAry_SPLIT = Split(strWkAry_REPLACE(intL), "-")
                     strWkWHERE_REPORT2 = strWkWHERE_REPORT2 & "(syh.REPOT BETWEEN " & strWkAry_SPLIT(0) & " AND " & strWkAry_SPLIT(1) & ")"
                 End If
             Next

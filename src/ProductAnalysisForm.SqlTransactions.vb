@@ -14,7 +14,7 @@ Partial Public Class ProductAnalysisForm
     Private Function fncSQL_TRAN() As String
         Dim strSQL As String                    'SQL分
 
-        Dim i, n, m As Integer                  'LOOP用
+        Dim intStart年日付 As Integer           '期首日付
 
         Dim intStart, intEnd As Integer         '開始日付,終了日付
 
@@ -24,13 +24,11 @@ Partial Public Class ProductAnalysisForm
 
 
         Dim マスタ_BUMON As String              'マスタJ(部門)
-        Dim マスタ_SIIRE As String              'マスタJ(仕入先)
         Dim マスタ_SEASON As String             'マスタJ(季節)
         Dim マスタ_HINBAN As String             'マスタJ(品番)
         Dim マスタ_ZKUBN As String
         Dim マスタ_SYOHN As String
         Dim マスタ_SYOHN2 As String
-        Dim マスタ_SYOHN3 As String
         Dim マスタ_CLASS As String
 
         Dim strWhereReport As String            'レポートパターン
@@ -41,9 +39,7 @@ Partial Public Class ProductAnalysisForm
         '-----------------------------------------------------------------------
         ' パラメータセット（取り込み期間）
         '-----------------------------------------------------------------------
-        i = 0
-        n = 0
-        m = 0
+        intStart年日付 = 0
 
         intStart = gudt検索条件.int売上期間_F
         intEnd = gudt検索条件.int売上期間_T
@@ -59,7 +55,7 @@ Partial Public Class ProductAnalysisForm
             .Fnc日付範囲取得()          '日付の範囲に該当する月日付情報取得
             .Fnc年月範囲取得()
 
-            m = .mintStart年日付
+            intStart年日付 = .mintStart年日付
         End With
 
         '-----------------------------------------------------------------------
@@ -71,13 +67,11 @@ Partial Public Class ProductAnalysisForm
 
 
         マスタ_BUMON = ""
-        マスタ_SIIRE = ""
         マスタ_SEASON = ""
         マスタ_HINBAN = ""
         マスタ_ZKUBN = ""
         マスタ_SYOHN = ""
         マスタ_SYOHN2 = ""
-        マスタ_SYOHN3 = ""
         マスタ_CLASS = ""
 
         If gudt検索条件.intTenpo_Sel <> 0 Then
@@ -198,7 +192,7 @@ Partial Public Class ProductAnalysisForm
 
         strSQL = strSQL & "  WHERE                                                        " & vbCrLf
         strSQL = strSQL & "           A.KAISYA       =       " & gintIni会社 & vbCrLf
-        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & m & " AND " & intEnd & vbCrLf
+        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & intStart年日付 & " AND " & intEnd & vbCrLf
         strSQL = strSQL & "    AND    A.KUBN         IN (1, 11, 2, 12)                    " & vbCrLf
         strSQL = strSQL & "    AND    NVL(A.JAN,0)   <>  0                                " & vbCrLf
         strSQL = strSQL & "    AND    A.DELDATE      =   0                                " & vbCrLf
@@ -245,7 +239,7 @@ Partial Public Class ProductAnalysisForm
 
         strSQL = strSQL & "  WHERE                                                        " & vbCrLf
         strSQL = strSQL & "           A.KAISYA       =       " & gintIni会社 & vbCrLf
-        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & m & " AND " & intEnd & vbCrLf
+        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & intStart年日付 & " AND " & intEnd & vbCrLf
         strSQL = strSQL & "    AND    A.KUBN         IN (1, 2, 3, 4, 11, 12)              " & vbCrLf
         strSQL = strSQL & "    AND    NVL(A.JAN,0)   <>  0                                " & vbCrLf
         strSQL = strSQL & "    AND    A.DELDATE      =   0                                " & vbCrLf
@@ -293,7 +287,7 @@ Partial Public Class ProductAnalysisForm
 
         strSQL = strSQL & "  WHERE                                                        " & vbCrLf
         strSQL = strSQL & "           A.KAISYA       =       " & gintIni会社 & vbCrLf
-        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & m & " AND " & intEnd & vbCrLf
+        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & intStart年日付 & " AND " & intEnd & vbCrLf
         strSQL = strSQL & "    AND    A.KUBN         IN (1, 2, 11, 12, 51)                " & vbCrLf
         strSQL = strSQL & "    AND    (NOT(A.KUBN = 11 AND A.FRKUBN = 90))                " & vbCrLf      '部内振替(返品)を対象外にする
         strSQL = strSQL & "    AND    NVL(A.JAN,0)   <>  0                                " & vbCrLf
@@ -318,7 +312,7 @@ Partial Public Class ProductAnalysisForm
     Private Function fncSQL_URI_ALL() As String
         Dim strSQL As String                    'SQL分
 
-        Dim i, n, m As Integer                  'LOOP用
+        Dim intStart年日付 As Integer           '期首日付
 
         Dim intStart, intEnd As Integer         '開始日付,終了日付
 
@@ -330,9 +324,7 @@ Partial Public Class ProductAnalysisForm
         '-----------------------------------------------------------------------
         ' パラメータセット（取り込み期間）
         '-----------------------------------------------------------------------
-        i = 0
-        n = 0
-        m = 0
+        intStart年日付 = 0
 
         intStart = gudt検索条件.int売上期間_F
         intEnd = gudt検索条件.int売上期間_T
@@ -348,7 +340,7 @@ Partial Public Class ProductAnalysisForm
             .Fnc日付範囲取得()          '日付の範囲に該当する月日付情報取得
             .Fnc年月範囲取得()
 
-            m = .mintStart年日付
+            intStart年日付 = .mintStart年日付
         End With
 
         '-----------------------------------------------------------------------
@@ -380,7 +372,7 @@ Partial Public Class ProductAnalysisForm
 
         strSQL = strSQL & "  WHERE                                                        " & vbCrLf
         strSQL = strSQL & "           A.KAISYA       =       " & gintIni会社 & vbCrLf
-        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & m & " AND " & intEnd & vbCrLf
+        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & intStart年日付 & " AND " & intEnd & vbCrLf
         strSQL = strSQL & "    AND    A.KUBN         IN (1, 11, 2, 12)                    " & vbCrLf
         strSQL = strSQL & "    AND    NVL(A.JAN,0)   <>  0                                " & vbCrLf
         strSQL = strSQL & "    AND    A.DELDATE      =   0                                " & vbCrLf
@@ -400,7 +392,7 @@ Partial Public Class ProductAnalysisForm
     Private Function fncSQL_SIR_ALL() As String
         Dim strSQL As String                    'SQL分
 
-        Dim i, n, m As Integer                  'LOOP用
+        Dim intStart年日付 As Integer           '期首日付
 
         Dim intStart, intEnd As Integer         '開始日付,終了日付
 
@@ -412,9 +404,7 @@ Partial Public Class ProductAnalysisForm
         '-----------------------------------------------------------------------
         ' パラメータセット（取り込み期間）
         '-----------------------------------------------------------------------
-        i = 0
-        n = 0
-        m = 0
+        intStart年日付 = 0
 
         intStart = gudt検索条件.int売上期間_F
         intEnd = gudt検索条件.int売上期間_T
@@ -430,7 +420,7 @@ Partial Public Class ProductAnalysisForm
             .Fnc日付範囲取得()          '日付の範囲に該当する月日付情報取得
             .Fnc年月範囲取得()
 
-            m = .mintStart年日付
+            intStart年日付 = .mintStart年日付
         End With
 
         '-----------------------------------------------------------------------
@@ -462,7 +452,7 @@ Partial Public Class ProductAnalysisForm
 
         strSQL = strSQL & "  WHERE                                                        " & vbCrLf
         strSQL = strSQL & "           A.KAISYA       =       " & gintIni会社 & vbCrLf
-        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & m & " AND " & intEnd & vbCrLf
+        strSQL = strSQL & "    AND    A.S_DATE       BETWEEN " & intStart年日付 & " AND " & intEnd & vbCrLf
         strSQL = strSQL & "    AND    A.KUBN         IN (1, 2, 3, 4, 11, 12)              " & vbCrLf
         strSQL = strSQL & "    AND    NVL(A.JAN,0)   <>  0                                " & vbCrLf
         strSQL = strSQL & "    AND    A.DELDATE      =   0                                " & vbCrLf
